@@ -1,0 +1,83 @@
+Imports M5.Data
+
+Public Class BaseDAO
+
+#Region " DATA MEMBERS "
+
+    ''' <summary>
+    ''' One DatabaseManager per table name, shared by every derived DAO in the process.
+    ''' </summary>
+    Protected Shared connTable As New System.Collections.Hashtable
+
+#End Region
+
+#Region " STATIC VARIABLES "
+
+    Private Shared _percorsoDati As String = ""
+
+#End Region
+
+#Region " PUBLIC PROPERTIES "
+    Public Shared Property PercorsoDati() As String
+        Get
+            Return _percorsoDati
+        End Get
+        Set(ByVal value As String)
+            _percorsoDati = value
+        End Set
+    End Property
+#End Region
+
+
+#Region "ConnectionManagement"
+    Protected Shared Sub InsertConnection(ByVal dbConn As DatabaseManager, ByVal tableName As String)
+        ' If the table already has an entry, that one is kept and dbConn is not stored.
+        If connTable.ContainsKey(tableName) = False Then
+            connTable.Add(tableName, dbConn)
+        End If
+    End Sub
+
+    Protected Shared Function GetConnection(ByVal tableName As String, ByVal azienda As String) As DatabaseManager
+        Dim db As DatabaseManager = Nothing
+
+        ' The connection string is built only on the first request for a table; later calls get
+        ' the cached instance.
+        If connTable.ContainsKey(tableName) = False Then
+            db = New M5.Data.DatabaseManager(Common.GetConnectionString(azienda, tableName), M5.Data.DBProviderEnum.Odbc)
+            InsertConnection(db, tableName)
+        Else
+            db = CType(connTable(tableName), M5.Data.DatabaseManager)
+        End If
+
+        Return db
+    End Function
+    Protected Shared Function IsConnectionCreated(ByVal tableName As String) As Boolean
+        If connTable.ContainsKey(tableName) = False Then
+            Return False
+        Else
+            Return True
+        End If
+    End Function
+
+    Public Shared Sub CloseAllConnections()
+        Dim myos As DatabaseManager
+        ' Keys are copied first because removing Hashtable entries while enumerating its Keys
+        ' throws. With no connections the array is empty and the loop does nothing.
+        Dim arrConnName(connTable.Keys.Count - 1) As String
+
+        connTable.Keys.CopyTo(arrConnName, 0)
+
+        Dim myConnName As String
+        For Each myConnName In arrConnName
+            myos = CType(connTable(myConnName), M5.Data.DatabaseManager)
+            ' The entry is removed before closing, so the next GetConnection for this table
+            ' creates a new connection.
+            connTable.Remove(myConnName)
+            If myos IsNot Nothing Then
+                myos.Close()
+                myos.Dispose()
+            End If
+        Next
+    End Sub
+#End Region
+End Class

@@ -183,7 +183,7 @@ Public Class GrigliaReport
     Public Function LeggiDati(ByRef _mydt As DataTable) As Integer
 
         ' The database path is the working directory, a backslash, then TipoMdb.
-        Dim _db As New DatabaseManager("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & MyApp.AppWorkingDirectory & "\" & _tipo & ";Persist Security Info=False", DBProviderEnum.DBProviderEnum_OleDb)
+        Dim _db As New DatabaseManager("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & MyApp.AppWorkingDirectory & "\" & _tipo & ";Persist Security Info=False", DBProviderEnum.Oledb)
 
         Dim _rv As Integer
 

@@ -61,7 +61,7 @@ Public Class frmReportPratiche
             .AddFiltroCombo("Provincia", DG_ControlloFiltro.ValTipoFiltro.Lista, "", "Obretor", "", "", "", False, "", False, "")
             .AddFiltroCombo("Stato pratica", DG_ControlloFiltro.ValTipoFiltro.Lista, "", "Obretor", "", "", "", False, "", False, "")
             ' Called last, once every filter above has been added.
-            .DG_ComponiPannelloFiltri()
+            .DG_ComponiPannelloFiltri(New String() {})
         End With
     End Sub
 
@@ -71,11 +71,11 @@ Public Class frmReportPratiche
     ''' control's combo. Date filters report problems through raisedError, while text filters report
     ''' through Utilizzato; each case touches only one of the two ByRef values.
     ''' </summary>
-    Protected Overrides Function getFiltro(ByVal ctrlFiltro As Obretor.Statistiche.Common.DG_ControlloFiltro, ByRef Utilizzato As Boolean, ByRef raisedError As String) As String
+    Protected Overrides Function getFiltro(ByVal ctrlFiltro As DG_ControlloFiltro, ByRef Utilizzato As Boolean, ByRef raisedError As String) As String
         ' The captions must match those registered in creaPannelloFiltri character for character,
         ' accents and apostrophes included. A caption with no case falls through to the empty
         ' return at the end.
-        Select Case CType(ctrlFiltro, Obretor.Statistiche.Common.DG_ControlloFiltro).DG_Cmb_Filtro.Text
+        Select Case CType(ctrlFiltro, DG_ControlloFiltro).DG_Cmb_Filtro.Text
             Case "Data pratica"
                 ' Both text boxes are passed, so each filter is a From/To range on the named field
                 ' rather than a single value.
@@ -168,12 +168,12 @@ Public Class frmReportPratiche
             ' PraticheDestinazioneInternoExterno puts pra_dest_procap_int.rpt on the chart button
             ' and pra_dest_procap_ext.rpt on the detail button. Swapping the files without
             ' swapping the captions would mislabel them.
-            Case AppConstants.EnumReportBiglietti.PraticheInternoEsternoTotale, AppConstants.EnumReportBiglietti.PraticheInternoEsterno, AppConstants.EnumReportBiglietti.PraticheInternoEsternoNoClienti, AppConstants.EnumReportBiglietti.PraticheDestinazioneInternoExterno
+            Case AppConstants.EnumReportPratiche.erpElencoPratichePromotore, AppConstants.EnumReportPratiche.erpPeriodoPromotori, AppConstants.EnumReportPratiche.erpPeriodoPromotoriSenzaClienti, AppConstants.EnumReportPratiche.erpElencoPraDestProcap
                 Me.DG_PannelloFiltri.btnGrafico.Text = "Uso Interno"
                 Me.DG_PannelloFiltri.btnDettaglio.Text = "Uso Esterno"
             ' Only the detail caption is set for this report, which matches it having only a
             ' detail layout below.
-            Case AppConstants.EnumReportBiglietti.PraticheDettaglioElementiLordo
+            Case AppConstants.EnumReportPratiche.erpPeriodoPromotoriLordo
                 Me.DG_PannelloFiltri.btnDettaglio.Text = "Dettaglio"
         End Select
 
@@ -182,7 +182,7 @@ Public Class frmReportPratiche
         ' here clears a flag or blanks an unused file field, and an index with no case leaves
         ' every field and flag as it was.
         Select Case _reportIndex
-            Case AppConstants.EnumReportBiglietti.PraticheZonPrvCli
+            Case AppConstants.EnumReportPratiche.erpZonaProvCliente
                 _reportFileDettaglio = "pra_zon_prv_cli.rpt"
                 _reportFileRiepilogo = "pra_zon_prv_cli_riep.rpt"
                 ' This report offers all three outputs, so all three files and all three flags are
@@ -192,7 +192,7 @@ Public Class frmReportPratiche
                 Me.DG_PannelloFiltri.ReportRiepilogo = True
                 Me.DG_PannelloFiltri.ReportGrafico = True
 
-            Case AppConstants.EnumReportBiglietti.PraticheTotalezon_prv_cli
+            Case AppConstants.EnumReportPratiche.erpZonaProvClienteTot
                 _reportFileDettaglio = "pra_zon_prv_cli_tot.rpt"
                 _reportFileRiepilogo = "pra_zon_prv_cli_riep_tot.rpt"
                 _reportFileGrafico = "pra_gra_zona_tot.rpt"
@@ -200,23 +200,23 @@ Public Class frmReportPratiche
                 Me.DG_PannelloFiltri.ReportRiepilogo = True
                 Me.DG_PannelloFiltri.ReportGrafico = True
 
-            Case AppConstants.EnumReportBiglietti.PraticheZonPrvCliProm
+            Case AppConstants.EnumReportPratiche.erpZonaProvClientePromotori
                 _reportFileDettaglio = "pra_zon_prv_cli_promotori.rpt"
                 _reportFileRiepilogo = "pra_zon_prv_cli_promotori_riep.rpt"
                 Me.DG_PannelloFiltri.ReportDettaglio = True
                 Me.DG_PannelloFiltri.ReportRiepilogo = True
 
-            Case AppConstants.EnumReportBiglietti.PraticheTotalezon_prv_cli_prom
+            Case AppConstants.EnumReportPratiche.erpZonaProvClientePromotoriTot
                 _reportFileDettaglio = "pra_zon_prv_cli_promotori_tot.rpt"
                 _reportFileRiepilogo = "pra_zon_prv_cli_promotori_riep_tot.rpt"
                 Me.DG_PannelloFiltri.ReportDettaglio = True
                 Me.DG_PannelloFiltri.ReportRiepilogo = True
 
-            Case AppConstants.EnumReportBiglietti.PraticheDestinazione
+            Case AppConstants.EnumReportPratiche.erpGraficoDestinazioni
                 _reportFileGrafico = "pra_periodo_destinazione.rpt"
                 Me.DG_PannelloFiltri.ReportGrafico = True
 
-            Case AppConstants.EnumReportBiglietti.PraticheStatisticoRiepilogo
+            Case AppConstants.EnumReportPratiche.erpGraficoCodStatistici
                 ' Only this report and the three esposizione reports show the statistical-code
                 ' selector. This one starts on index 4, the fifth entry, while the other three
                 ' start on index 0.
@@ -227,81 +227,81 @@ Public Class frmReportPratiche
                 _reportFileGrafico = "pra_periodo_stat_riep.rpt"
                 Me.DG_PannelloFiltri.ReportGrafico = True
 
-            Case AppConstants.EnumReportBiglietti.PraticheProgettoZonPrvCli
+            Case AppConstants.EnumReportPratiche.erpProgrammaZonaProvCliente
                 _reportFileDettaglio = "pra_prg_zon_prv_cli.rpt"
                 _reportFileRiepilogo = "pra_prg_zon_prv_cli_riep.rpt"
                 Me.DG_PannelloFiltri.ReportDettaglio = True
                 Me.DG_PannelloFiltri.ReportRiepilogo = True
 
-            Case AppConstants.EnumReportBiglietti.PraticheClienti
+            Case AppConstants.EnumReportPratiche.erpGraficoCliente
                 _reportFileGrafico = "pra_periodo_clienti.rpt"
                 Me.DG_PannelloFiltri.ReportGrafico = True
 
-            Case AppConstants.EnumReportBiglietti.PraticheDettaglio
+            Case AppConstants.EnumReportPratiche.erpElencoPratiche
                 _reportFileDettaglio = "pra_pratiche.rpt"
                 Me.DG_PannelloFiltri.ReportDettaglio = True
 
-            Case AppConstants.EnumReportBiglietti.PraticheCategoriaGruppoClienti
+            Case AppConstants.EnumReportPratiche.erpElencoPraticheTipologiaCliente
                 _reportFileDettaglio = "pra_cat_grp_clienti.rpt"
                 Me.DG_PannelloFiltri.ReportDettaglio = True
 
-            Case AppConstants.EnumReportBiglietti.PraticheDestinazioneDettaglio
+            Case AppConstants.EnumReportPratiche.erpElencoPraticheDestinazione
                 _reportFileDettaglio = "pra_destinazione.rpt"
                 Me.DG_PannelloFiltri.ReportDettaglio = True
 
             ' Assigns the two files behind the "Uso Interno" and "Uso Esterno" captions set in the
             ' first Select.
-            Case AppConstants.EnumReportBiglietti.PraticheInternoEsternoTotale
+            Case AppConstants.EnumReportPratiche.erpElencoPratichePromotore
                 _reportFileGrafico = "pra_pratiche_prom.rpt"
                 _reportFileDettaglio = "pra_pratiche_prom_ext.rpt"
                 Me.DG_PannelloFiltri.ReportGrafico = True
                 Me.DG_PannelloFiltri.ReportDettaglio = True
 
-            Case AppConstants.EnumReportBiglietti.PraticheDettaglioElementi
+            Case AppConstants.EnumReportPratiche.erpPeriodo
                 _reportFileDettaglio = "pra_periodo_periodi.rpt"
                 Me.DG_PannelloFiltri.ReportDettaglio = True
 
-            Case AppConstants.EnumReportBiglietti.PraticheUtenti
+            Case AppConstants.EnumReportPratiche.erpGestPraticheUtenti
                 _reportFileGrafico = "pra_periodo_utenti.rpt"
                 Me.DG_PannelloFiltri.ReportGrafico = True
 
-            Case AppConstants.EnumReportBiglietti.PraticheFiliali
+            Case AppConstants.EnumReportPratiche.erpGestPraticheFiliali
                 _reportFileRiepilogo = "pra_periodo_filiali_riep.rpt"
                 Me.DG_PannelloFiltri.ReportRiepilogo = True
 
-            Case AppConstants.EnumReportBiglietti.PraticheNoProfitDettaglio
+            Case AppConstants.EnumReportPratiche.erpPeriodoNonProvv
                 _reportFileDettaglio = "pra_period_np.rpt"
                 Me.DG_PannelloFiltri.ReportDettaglio = True
 
-            Case AppConstants.EnumReportBiglietti.PraticheInternoEsterno
+            Case AppConstants.EnumReportPratiche.erpPeriodoPromotori
                 _reportFileGrafico = "pra_periodo_promotori_interno.rpt"
                 _reportFileDettaglio = "pra_periodo_promotori.rpt"
                 Me.DG_PannelloFiltri.ReportDettaglio = True
                 Me.DG_PannelloFiltri.ReportGrafico = True
 
-            Case AppConstants.EnumReportBiglietti.PraticheProfitLoss
+            Case AppConstants.EnumReportPratiche.erpProfitLoss
                 _reportFileDettaglio = "pra_profit_loss.rpt"
                 Me.DG_PannelloFiltri.ReportDettaglio = True
 
-            Case AppConstants.EnumReportBiglietti.PraticheStatisticaEspoSevizio
+            Case AppConstants.EnumReportPratiche.erpPraStatServizio
                 Me.DG_PannelloFiltri.CmbCodStat.Visible = True
                 Me.DG_PannelloFiltri.CmbCodStat.SelectedIndex = 0
                 _reportFileDettaglio = "pra_stat_esp_servizio.rpt"
                 Me.DG_PannelloFiltri.ReportDettaglio = True
 
-            Case AppConstants.EnumReportBiglietti.PraticheStatisticaEspoCliente
+            Case AppConstants.EnumReportPratiche.erpPraStatCliente
                 Me.DG_PannelloFiltri.CmbCodStat.Visible = True
                 Me.DG_PannelloFiltri.CmbCodStat.SelectedIndex = 0
                 _reportFileDettaglio = "pra_stat_esp_cliente.rpt"
                 Me.DG_PannelloFiltri.ReportDettaglio = True
 
-            Case AppConstants.EnumReportBiglietti.PraticheStatisticaEspoOperatore
+            Case AppConstants.EnumReportPratiche.erpPraStatOperatore
                 Me.DG_PannelloFiltri.CmbCodStat.Visible = True
                 Me.DG_PannelloFiltri.CmbCodStat.SelectedIndex = 0
                 _reportFileDettaglio = "pra_stat_esp_operatore.rpt"
                 Me.DG_PannelloFiltri.ReportDettaglio = True
 
-            Case AppConstants.EnumReportBiglietti.PraticheDestinazioneInternoExterno
+            Case AppConstants.EnumReportPratiche.erpElencoPraDestProcap
                 _reportFileDettaglio = "pra_dest_procap_ext.rpt"
                 _reportFileGrafico = "pra_dest_procap_int.rpt"
                 Me.DG_PannelloFiltri.ReportDettaglio = True
@@ -309,34 +309,34 @@ Public Class frmReportPratiche
 
             ' Unlike PraticheStatisticoRiepilogo, this summary chart does not touch the
             ' statistical-code selector.
-            Case AppConstants.EnumReportBiglietti.PraticheStatisticoRiepilogo2
+            Case AppConstants.EnumReportPratiche.erpGraficoCodStatistici2
                 _reportFileGrafico = "pra_periodo_stat_riep2.rpt"
                 Me.DG_PannelloFiltri.ReportGrafico = True
 
-            Case AppConstants.EnumReportBiglietti.PraticheZonPrvCliRiepExt
+            Case AppConstants.EnumReportPratiche.erpZonaProvClienteExt
                 _reportFileDettaglio = "pra_zon_prv_cli_riep_ext.rpt"
                 Me.DG_PannelloFiltri.ReportDettaglio = True
 
-            Case AppConstants.EnumReportBiglietti.PraticheZonPrvCliRiepExtTot
+            Case AppConstants.EnumReportPratiche.erpZonaProvClienteExtTot
                 _reportFileDettaglio = "pra_zon_prv_cli_riep_ext_tot.rpt"
                 Me.DG_PannelloFiltri.ReportDettaglio = True
 
-            Case AppConstants.EnumReportBiglietti.PraticheDestinazionePromotore
+            Case AppConstants.EnumReportPratiche.erpPeriodoPromotoriTot
                 _reportFileDettaglio = "pra_periodo_promotoriTot.rpt"
                 Me.DG_PannelloFiltri.ReportDettaglio = True
 
-            Case AppConstants.EnumReportBiglietti.PraticheInternoEsternoNoClienti
+            Case AppConstants.EnumReportPratiche.erpPeriodoPromotoriSenzaClienti
                 _reportFileGrafico = "pra_periodo_promotori_interno_no_clienti.rpt"
                 _reportFileDettaglio = "pra_periodo_promotori_no_clienti.rpt"
                 Me.DG_PannelloFiltri.ReportDettaglio = True
                 Me.DG_PannelloFiltri.ReportGrafico = True
 
             ' Its detail file goes with the "Dettaglio" caption set in the first Select.
-            Case AppConstants.EnumReportBiglietti.PraticheDettaglioElementiLordo
+            Case AppConstants.EnumReportPratiche.erpPeriodoPromotoriLordo
                 _reportFileDettaglio = "pra_periodo_promotori_lordo.rpt"
                 Me.DG_PannelloFiltri.ReportDettaglio = True
 
-            Case AppConstants.EnumReportBiglietti.PraticheDestinazioneLordo
+            Case AppConstants.EnumReportPratiche.erpGraficoDestinazioniLordo
                 _reportFileGrafico = "pra_periodo_destinazione_lordo.rpt"
                 Me.DG_PannelloFiltri.ReportGrafico = True
 

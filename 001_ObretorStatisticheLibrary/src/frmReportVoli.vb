@@ -37,7 +37,7 @@ Public Class frmReportVoli
             .AddFiltroCombo("Vuoto per pieno", New String() {"YES", "NO"}, _
                             "DG_ControlloFiltro3", False, False, True)
 
-            .DG_ComponiPannelloFiltri()
+            .DG_ComponiPannelloFiltri(New String() {})
 
         End With
 

@@ -1,4 +1,3 @@
-Imports M5.Data
 
 Public Class AnagraficheDAO
     Inherits BaseDAO

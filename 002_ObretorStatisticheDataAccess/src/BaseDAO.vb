@@ -1,4 +1,3 @@
-Imports M5.Data
 
 Public Class BaseDAO
 
@@ -43,10 +42,10 @@ Public Class BaseDAO
         ' The connection string is built only on the first request for a table; later calls get
         ' the cached instance.
         If connTable.ContainsKey(tableName) = False Then
-            db = New M5.Data.DatabaseManager(Common.GetConnectionString(azienda, tableName), M5.Data.DBProviderEnum.Odbc)
+            db = New DatabaseManager(Common.GetConnectionString(azienda, tableName), DBProviderEnum.Odbc)
             InsertConnection(db, tableName)
         Else
-            db = CType(connTable(tableName), M5.Data.DatabaseManager)
+            db = CType(connTable(tableName), DatabaseManager)
         End If
 
         Return db
@@ -69,7 +68,7 @@ Public Class BaseDAO
 
         Dim myConnName As String
         For Each myConnName In arrConnName
-            myos = CType(connTable(myConnName), M5.Data.DatabaseManager)
+            myos = CType(connTable(myConnName), DatabaseManager)
             ' The entry is removed before closing, so the next GetConnection for this table
             ' creates a new connection.
             connTable.Remove(myConnName)

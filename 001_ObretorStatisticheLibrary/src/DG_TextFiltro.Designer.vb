@@ -19,7 +19,7 @@ Partial Class DG_TextFiltro
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.DG_Text = New System.Windows.Forms.MaskedTextBox
+        Me.DG_Text = New DG_TextFiltro.TestoFiltro
         Me.DG_Button = New System.Windows.Forms.Button
         Me.DG_Combo = New System.Windows.Forms.ComboBox
         Me.SuspendLayout()
@@ -62,7 +62,7 @@ Partial Class DG_TextFiltro
         Me.PerformLayout()
 
     End Sub
-    Public WithEvents DG_Text As System.Windows.Forms.MaskedTextBox
+    Public WithEvents DG_Text As DG_TextFiltro.TestoFiltro
     Public WithEvents DG_Button As System.Windows.Forms.Button
     Public WithEvents DG_Combo As System.Windows.Forms.ComboBox
 

@@ -14,4 +14,30 @@ Public Class DG_TextFiltro
         RaiseEvent DG_BottoneFiltro_Click(sender, e)
     End Sub
 
+    ''' <summary>
+    ''' The value chosen in the combo of a Combo filter is the box's value, which getFiltro reads.
+    ''' </summary>
+    Private Sub DG_Combo_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DG_Combo.SelectedIndexChanged
+        DG_Text.Text = DG_Combo.Text
+    End Sub
+
+    ''' <summary>
+    ''' The value box. A box left empty stays empty when its mask is removed: Mono carries the free
+    ''' positions of the previous mask over as prompt characters ("__/__/__").
+    ''' </summary>
+    Public Class TestoFiltro
+        Inherits MaskedTextBox
+
+        Public Shadows Property Mask() As String
+            Get
+                Return MyBase.Mask
+            End Get
+            Set(ByVal value As String)
+                Dim vuoto As Boolean = Not Text.Any(AddressOf Char.IsLetterOrDigit)
+                MyBase.Mask = value
+                If vuoto AndAlso value = "" Then Text = ""
+            End Set
+        End Property
+    End Class
+
 End Class

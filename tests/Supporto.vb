@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports Mono.Data.Sqlite
 
 ''' <summary>Helpers that drive the screens as a person does.</summary>
@@ -77,6 +76,32 @@ Public Module Supporto
 
     Public Function Formula(form As frmReportBase) As String
         Return Visore(form).Split({vbCrLf, vbLf}, StringSplitOptions.None).Single(Function(r) r.StartsWith("Formula: ")).Substring(9)
+    End Function
+
+    ''' <summary>
+    ''' Chooses a Lista filter, types testo and clicks the search button: gives back the values the
+    ''' search window lists and clicks the row of scegli (or closes the window when it is Nothing).
+    ''' </summary>
+    Public Function Cerca(form As frmReportBase, numero As Integer, filtro As String, testo As String, Optional scegli As String = Nothing) As List(Of String)
+        Dim controllo As DG_ControlloFiltro = Riga(form, numero)
+        controllo.DG_Cmb_Filtro.SelectedItem = filtro
+        controllo.DG_TextFiltro1.DG_Text.Text = testo
+        Dim valori As New List(Of String)
+        AlDialogo(Function(f) f.Controls.OfType(Of GrigliaReport)().Any(),
+                  Sub(f)
+                      Dim griglia As GrigliaReport = f.Controls.OfType(Of GrigliaReport)().Single()
+                      For Each r As DataGridViewRow In griglia.Rows
+                          valori.Add(CStr(r.Cells(0).Value))
+                      Next
+                      If scegli Is Nothing Then
+                          f.Close()
+                      Else
+                          Dim clic As New DataGridViewCellEventArgs(0, valori.IndexOf(scegli))
+                          GetType(DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(griglia, {clic})
+                      End If
+                  End Sub)
+        controllo.DG_TextFiltro1.DG_Button.PerformClick()
+        Return valori
     End Function
 
     Public Function Visore(form As frmReportBase) As String

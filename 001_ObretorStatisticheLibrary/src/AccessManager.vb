@@ -21,7 +21,7 @@ Public Class AccessManager
 			Connection = DB.GetDBConnection()
 			' The restriction array is catalog, schema, table. An absent table has no columns and
 			' so gives no rows, which means any row proves the table exists.
-			dtSchema = CType(Connection, OleDbConnection).GetOleDbSchemaTable(OleDbSchemaGuid.Columns, New Object() {Nothing, Nothing, tableName})
+			dtSchema = Connection.GetSchema("Columns", New String() {Nothing, Nothing, tableName})
 			If (dtSchema IsNot Nothing) AndAlso (dtSchema.Rows.Count <> 0) Then
 				Return True
 			Else
@@ -45,13 +45,12 @@ Public Class AccessManager
 	Public Shared Sub CreaTableTratte(ByVal filePath As String)
 		Dim DB As DatabaseManager = Nothing
 		Dim Conn As DbConnection
-		Dim ConnessioneMDB As OleDbConnection
 		Dim ConnectionString As String
 		Dim dt As DataTable = Nothing
 
-		Dim dbAdapter As OleDbDataAdapter = Nothing
+		Dim dbAdapter As DbDataAdapter = Nothing
 		Dim ds As DataSet = Nothing
-		Dim dbCommBldr As OleDbCommandBuilder = Nothing
+		Dim dbCommBldr As DbCommandBuilder = Nothing
 		Dim tmpSQL As String()
 		Dim i_TrattaMax As Integer = 16
 		' An upper bound of 16 gives 17 slots. Slot 0 stays unused because the loop runs from 1 to
@@ -92,16 +91,17 @@ Public Class AccessManager
 			DB.ExecNonQueries(tmpSQL)
 
 			Conn = DB.GetDBConnection()
-			ConnessioneMDB = CType(Conn, OleDbConnection)
     
-			dbAdapter = New OleDbDataAdapter()
+			dbAdapter = DbProviderFactories.GetFactory(Conn).CreateDataAdapter()
 			ds = New DataSet()
     
 			' Filling from the new, empty table gives a DataTable with the Tratte schema, and the
 			' command builder generates its INSERT from that.
-			dbAdapter.SelectCommand = New OleDb.OleDbCommand("SELECT * FROM Tratte", ConnessioneMDB)
+			dbAdapter.SelectCommand = Conn.CreateCommand()
+			dbAdapter.SelectCommand.CommandText = "SELECT * FROM Tratte"
 
-			dbCommBldr = New OleDbCommandBuilder(dbAdapter)
+			dbCommBldr = DbProviderFactories.GetFactory(Conn).CreateCommandBuilder()
+			dbCommBldr.DataAdapter = dbAdapter
 			dbAdapter.Fill(ds)
 			
 			' Tickets whose tr1 is empty or NULL are skipped, because NULL <> '' is not true in

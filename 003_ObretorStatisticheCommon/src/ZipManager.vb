@@ -49,9 +49,9 @@ Public Class ZipManager
     Private Shared Function HasParentSegment(entryName As String) As Boolean
         ' Both separators are split because archive names may use either.
         For Each segment As String In entryName.Split("/"c, "\"c)
-            ' A segment made only of dots and spaces that contains ".." counts as a parent
+            ' A segment made only of dots and spaces that holds ".." once spaces are dropped is a parent
             ' step, so "a/../b" and "a/. ./b" match but "a..b" does not.
-            If segment.Contains("..") AndAlso segment.Trim(" "c, "."c) = "" Then
+            If segment.Replace(" ", "").Contains("..") AndAlso segment.Trim(" "c, "."c) = "" Then
                 Return True
             End If
         Next

@@ -26,6 +26,7 @@ Partial Class DG_TextFiltro
         '
         'DG_Text
         '
+        Me.DG_Text.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.DG_Text.Location = New System.Drawing.Point(0, 0)
         Me.DG_Text.Name = "DG_Text"
         Me.DG_Text.Size = New System.Drawing.Size(123, 20)
@@ -33,6 +34,7 @@ Partial Class DG_TextFiltro
         '
         'DG_Button
         '
+        Me.DG_Button.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.DG_Button.Location = New System.Drawing.Point(124, 0)
         Me.DG_Button.Name = "DG_Button"
         Me.DG_Button.Size = New System.Drawing.Size(21, 20)
@@ -41,6 +43,7 @@ Partial Class DG_TextFiltro
         '
         'DG_Combo
         '
+        Me.DG_Combo.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.DG_Combo.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.DG_Combo.FormattingEnabled = True
         Me.DG_Combo.Location = New System.Drawing.Point(0, 0)

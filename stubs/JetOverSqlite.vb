@@ -210,6 +210,7 @@ Namespace Statistiche.Stubs.Jet
     Public Class JetCommandBuilder
         Inherits DbCommandBuilder
 
+        ''' <summary>Nothing to add: SQLite binds each parameter by the type of its value.</summary>
         Protected Overrides Sub ApplyParameterInfo(parameter As DbParameter, row As DataRow, statementType As StatementType, whereClause As Boolean)
         End Sub
         Protected Overrides Function GetParameterName(parameterOrdinal As Integer) As String

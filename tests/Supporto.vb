@@ -67,13 +67,6 @@ Public Module Supporto
         controllo.DG_TextFiltro1.DG_Combo.SelectedItem = valore
     End Sub
 
-    ''' <summary>Empties every filter row.</summary>
-    Public Sub Svuota(form As frmReportBase)
-        For numero As Integer = 1 To 6
-            Riga(form, numero).Azzera()
-        Next
-    End Sub
-
     Public Function Formula(form As frmReportBase) As String
         Return Visore(form).Split({vbCrLf, vbLf}, StringSplitOptions.None).Single(Function(r) r.StartsWith("Formula: ")).Substring(9)
     End Function

@@ -147,4 +147,14 @@ Public Class ReportTests
         StringAssert.Contains("Visualizzazione report" & Environment.NewLine & "Nome: top_voli_data.rpt" & Environment.NewLine & "Formula: ( {Obretor.VP} = ""N"")", log)
     End Sub
 
+    <Test>
+    Public Sub EveryLayoutThatAScreenNamesIsShipped()
+        Dim radice As String = Path.Combine(TestContext.CurrentContext.TestDirectory, "..", "..", "..", "..")
+        For Each sorgente As String In Directory.GetFiles(Path.Combine(radice, "001_ObretorStatisticheLibrary", "src"), "frmReport*.vb")
+            For Each nome As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches(File.ReadAllText(sorgente), """(\w+\.rpt)""")
+                FileAssert.Exists(Path.Combine(radice, "stubs", "layouts", nome.Groups(1).Value))
+            Next
+        Next
+    End Sub
+
 End Class

@@ -70,6 +70,11 @@ Public Class ReportTests
             ScegliReport(form, "Dettaglio")
             Assert.AreEqual("( {Obretor.VP} = ""Y"") and (  {Obretor.Cod Partenza} = ""MXP"") and (  {Obretor.Dest} <> ""PMO"") and ( {Obretor.Servizio} >= ""VOLO01"" AND {Obretor.Servizio} <= ""VOLO02"")", Formula(form))
         End Using
+        Using form As frmReportBase = Apri("voli", "3000")
+            Filtra(form, 2, "Codice Servizio", "", "VOLO02")
+            ScegliReport(form, "Dettaglio")
+            Assert.AreEqual("({Obretor.Servizio} <= ""VOLO02"")", Formula(form))
+        End Using
     End Sub
 
     <Test>
@@ -97,6 +102,18 @@ Public Class ReportTests
             Filtra(form, 6, "Codice Servizio", "VOLO02")
             ScegliReport(form, "Dettaglio")
             Assert.AreEqual("({Obretor.Dest} >= ""PMO"") and ( {Obretor.Servizio} >= ""VOLO01"" or {Obretor.Servizio} >= ""VOLO02"")", Formula(form))
+        End Using
+    End Sub
+
+    <Test>
+    Public Sub PeriodoTableJoinsTheFilter()
+        ScriviLayout("big_periodo_fat.rpt", "Obretor", "Periodo")
+        Using form As frmReportBase = Apri("biglietti", "1001")
+            ScegliReport(form, "Uso Interno")
+            Assert.AreEqual("({obretor.id} = {periodo.id})", Formula(form))
+            Filtra(form, 3, "Cliente", "ROSSI SPA")
+            ScegliReport(form, "Uso Interno")
+            Assert.AreEqual("({obretor.id} = {periodo.id}) and (({Obretor.Cliente} >= ""ROSSI SPA""))", Formula(form))
         End Using
     End Sub
 

@@ -147,10 +147,10 @@ Public Class frmReportBase
                 End If
 
                 If toValue.ToUpper() = "Valori vuoti".ToUpper() Then
-                    sb.AppendFormat(" AND {0} <= ''", GetQueryFieldName(nomeTabella, nomeCampo))
+                    sb.AppendFormat("{0}{1} <= ''", If(sb.Length > 0, " AND ", ""), GetQueryFieldName(nomeTabella, nomeCampo))
 
                 ElseIf toValue <> strTemp Then
-                    sb.AppendFormat(" AND {0} <= ""{1}""", GetQueryFieldName(nomeTabella, nomeCampo), toValue.Replace("""", """"""))
+                    sb.AppendFormat("{0}{1} <= ""{2}""", If(sb.Length > 0, " AND ", ""), GetQueryFieldName(nomeTabella, nomeCampo), toValue.Replace("""", """"""))
                 End If
             Else
                 If fromValue <> strTemp Then
@@ -604,7 +604,9 @@ Public Class frmReportBase
                 MyApp.ShowAlertMessage(raisedError)
                 Return
             End If
-            ' Creo il report document
+            ' Creo il report document, rilasciando quello mostrato finora
+            CrystalReportViewer1.ReportSource = Nothing
+            _rptDocument.Dispose()
             _rptDocument = New CrystalDecisions.CrystalReports.Engine.ReportDocument()
 
             ' Carico il report scelto
@@ -747,10 +749,12 @@ Public Class frmReportBase
                     Else
                         _rptDocument.RecordSelectionFormula = "({obretor.id} = {periodo.id}) and (" + filtro + ") and (" + _rptDocument.RecordSelectionFormula + ")"
                     End If
+                ElseIf _rptDocument.RecordSelectionFormula = "" Then
+                    _rptDocument.RecordSelectionFormula = filtro
+                Else
+                    _rptDocument.RecordSelectionFormula = "(" + filtro + ") and (" + _rptDocument.RecordSelectionFormula + ")"
                 End If
             End If
-
-            _rptDocument.RecordSelectionFormula = filtro
 
             'inserimento del titolo
             _rptDocument.DataDefinition.FormulaFields("titolo").Text = "'" & DG_PannelloFiltri.txtTitoloReport.Text.Trim().Replace("'", "''") & "'"

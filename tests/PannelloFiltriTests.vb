@@ -28,9 +28,23 @@ Public Class PannelloFiltriTests
             Assert.IsTrue(riga1.DG_TextFiltro1.DG_Combo.Visible)
             Assert.IsFalse(riga1.DG_TextFiltro1.DG_Text.Visible)
             CollectionAssert.AreEqual({"", "YES", "NO"}, riga1.DG_TextFiltro1.DG_Combo.Items)
+            riga1.DG_Cmb_Filtro.SelectedItem = "Destinazione"
+            Assert.IsTrue(riga1.DG_TextFiltro2.DG_Text.Visible)
+            Assert.IsFalse(riga1.DG_TextFiltro2.DG_Combo.Visible)
             Dim riga2 As DG_ControlloFiltro = Riga(form, 2)
             riga2.DG_Cmb_Filtro.SelectedItem = "Data Partenza"
             Assert.AreEqual("00/00/00", riga2.DG_TextFiltro2.DG_Text.Mask)
+        End Using
+    End Sub
+
+    <Test>
+    Public Sub ResetUnchecksEveryQuickFilter()
+        Using pannello As New DG_PannelloFiltriReport
+            pannello.DG_ComponiPannelloFiltri({"Solo Italia", "Solo estero"})
+            pannello.clb_FiltriVeloci.SetItemChecked(0, True)
+            pannello.clb_FiltriVeloci.SetItemChecked(1, True)
+            pannello.DG_Azzera()
+            Assert.AreEqual(0, pannello.clb_FiltriVeloci.CheckedItems.Count)
         End Using
     End Sub
 

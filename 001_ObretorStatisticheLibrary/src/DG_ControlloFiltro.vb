@@ -76,6 +76,10 @@ Public Class DG_ControlloFiltro
 
         DG_TextFiltro1.DG_Button.Visible = True
         DG_TextFiltro2.DG_Button.Visible = True
+        DG_TextFiltro1.DG_Text.Visible = True
+        DG_TextFiltro2.DG_Text.Visible = True
+        DG_TextFiltro1.DG_Combo.Visible = False
+        DG_TextFiltro2.DG_Combo.Visible = False
 
         ' Both fields and buttons are reset before this check, so clearing the selection still
         ' empties the fields but raises no change event.
@@ -155,6 +159,7 @@ Public Class DG_ControlloFiltro
                         Dim FrmCalend As New FormCalendario()
                         FrmCalend.DG_RicercaDate = True
                         FrmCalend.ShowDialog()
+                        FrmCalend.Dispose()
                         ' The shared search value is copied into the field after the dialog
                         ' closes, whatever way it was closed.
                         DatoDestinazione.Text = DG_VariabiliComuni.ValoreDelCampoDiRicerca

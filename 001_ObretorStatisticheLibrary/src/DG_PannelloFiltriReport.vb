@@ -221,8 +221,9 @@ Public Class DG_PannelloFiltriReport
                     .SelectedItem = StT.NomeFiltro
                 End If
             Next
-            ' The drop-down shows every filter without scrolling.
-            .MaxDropDownItems = .Items.Count
+            ' The drop-down shows every filter without scrolling, within the 1 to 100 rows it
+            ' accepts.
+            .MaxDropDownItems = Math.Max(1, Math.Min(.Items.Count, 100))
         End With
     End Sub
     Public Sub DG_Azzera()
@@ -233,7 +234,7 @@ Public Class DG_PannelloFiltriReport
         Me.DG_ControlloFiltro5.Azzera()
         Me.DG_ControlloFiltro6.Azzera()
         Dim DG_Cont As Integer
-        For DG_Cont = 1 To Me.clb_FiltriVeloci.Items.Count - 1
+        For DG_Cont = 0 To Me.clb_FiltriVeloci.Items.Count - 1
             Me.clb_FiltriVeloci.SetItemCheckState(DG_Cont, CheckState.Unchecked)
         Next
     End Sub
@@ -273,6 +274,7 @@ Public Class DG_PannelloFiltriReport
             .Text = Me.DG_TitoloFormRicerca
             .ShowDialog()
         End With
+        DG_Form.Dispose()
         ' An empty shared value leaves the target box unchanged, so closing the search without a
         ' choice keeps the earlier text.
         If DG_VariabiliComuni.ValoreDelCampoDiRicerca.ToString.Length > 0 Then

@@ -475,7 +475,7 @@ Public Class frmReportEspletamenti
 
             Case "Filiale"
                 lista.DG_AggiungiColonna("Filiale", "Filiale", "String", True, 0, False, False, False, True, "BOTTONE", False, "", "", "", "", "", "", -1, False)
-                lista.DG_AggiungiColonna("Filiale", "Filiale", "String", True, 0, False, False, False, False, "NO", False, "", "", "", "", "", "", -1, False)
+                lista.DG_AggiungiColonna("Descrizione", "Descrizione", "String", True, 0, False, False, False, False, "NO", False, "", "", "", "", "", "", -1, False)
                 lista.SetSqlString = _
                                   "SELECT DISTINCT [filiale], " & _
                                                   "[Des filiale] " & _

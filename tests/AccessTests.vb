@@ -18,6 +18,10 @@ Public Class AccessTests
             Cerca(form, 3, "Cliente", "", "Valori vuoti")
             Assert.AreEqual(" ", Riga(form, 3).DG_TextFiltro1.DG_Text.Text)
         End Using
+        EseguiSqlite(Path.Combine(Cartella, "BIG1.mdb"), "UPDATE Obretor SET Cliente = 'D''ANNA SRL' WHERE Cliente = 'VERDI SRL'")
+        Using form As frmReportBase = Apri("biglietti", "1001")
+            CollectionAssert.AreEqual({"D'ANNA SRL"}, Cerca(form, 3, "Cliente", "D'A"))
+        End Using
     End Sub
 
     <Test>

@@ -17,6 +17,10 @@ Public Class PannelloFiltriTests
             riga2.DG_TextFiltro1.DG_Button.PerformClick()
             Assert.AreSame(riga2.DG_TextFiltro1.DG_Text, destinazione)
             Assert.AreEqual("%ros", ricerca)
+            riga2.DG_TextFiltro1.DG_Text.Text = "D'A"
+            AlDialogo(Function(f) f.Controls.OfType(Of GrigliaReport)().Any(), Sub(f) f.Close())
+            riga2.DG_TextFiltro1.DG_Button.PerformClick()
+            Assert.AreEqual("D''A", ricerca)
         End Using
     End Sub
 

@@ -78,7 +78,6 @@ Module DG_FunzioniComuni
         If Not String.IsNullOrEmpty(Valore) Then
 
             Valore = Replace(Valore, "'", "''")
-            Valore = Replace(Valore, "'", "''")
 
         End If
 

@@ -511,9 +511,10 @@ Public Class frmReportBiglietti
         GrigliaDestinazione.TipoMdb = "BIG1.MDB"
         Dim Tabella As New DataTable
         Dim ret As Integer = 0
-        ' Doubling each single quote lets the typed prefix sit inside the quoted SQL literals
-        ' below. The blank and "." checks still test the raw RicercaConPuntino text.
-        Dim ricercaSql As String = Replace(RicercaConPuntino, "'", "''")
+        ' The panel has already doubled each single quote, so the typed prefix sits inside the
+        ' quoted SQL literals below as it is. A lone "." asks for no prefix, as an empty text does.
+        If RicercaConPuntino = "." Then RicercaConPuntino = ""
+        Dim ricercaSql As String = RicercaConPuntino
         ' Inside this handler, FormRicerca is the ByRef parameter, which shadows the WithEvents
         ' field of the same name. The grid is parented to the form passed in by the event.
         GrigliaDestinazione.Parent = FormRicerca
@@ -521,8 +522,6 @@ Public Class frmReportBiglietti
             Case CmbCompagnia
                 GrigliaDestinazione.DG_AggiungiColonna(CmbCompagnia, CmbCompagnia, "String", True, 0, False, False, False, True, "BOTTONE", False, "", "", "", "", "", "", -1, False)
                 GrigliaDestinazione.DG_AggiungiColonna(CmbDescrizione, CmbDescrizione, "String", True, 0, False, False, False, False, "NO", False, "", "", "", "", "", "", -1, False)
-                ' Only the Compagnia lookup treats a lone "." as no prefix. Every other lookup
-                ' below checks only for an empty string.
                 If (RicercaConPuntino = "") Or (RicercaConPuntino = ".") Then
                     GrigliaDestinazione.SetSqlString = "SELECT DISTINCT(cmp) AS Compagnia, [descr cmp] AS Descrizione FROM obretor " _
                         & "ORDER BY cmp"

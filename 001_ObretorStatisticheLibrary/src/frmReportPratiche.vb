@@ -364,10 +364,9 @@ Public Class frmReportPratiche
 
         Dim dt As New DataTable
         Dim res As Integer = 0
-        ' Single quotes are doubled so the typed text can sit inside the quoted SQL literals
-        ' below. For example, ab'c becomes ab''c. The emptiness tests still use the raw
-        ' RicercaConPuntino.
-        Dim ricercaSql As String = Replace(RicercaConPuntino, "'", "''")
+        ' The panel has already doubled each single quote (ab'c comes as ab''c), so the typed text
+        ' sits inside the quoted SQL literals below as it is.
+        Dim ricercaSql As String = RicercaConPuntino
         ' The grid is parented to the search form passed in by the panel, so it appears there and
         ' not on this report screen.
         GD.Parent = FormRicerca

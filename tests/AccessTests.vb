@@ -50,13 +50,20 @@ Public Class AccessTests
     End Sub
 
     <Test>
-    Public Sub TabellaShowsTheObretorRows()
+    Public Sub TabellaShowsTheObretorRowsOrTheDatabaseError()
         PreparaMdb("BIG1")
         Using form As frmTabella = CType(Program.CreaForm({"tabella", Path.Combine(Cartella, "BIG1.mdb")}), frmTabella)
             form.Show()
             Application.DoEvents()
             Assert.AreEqual(4, form.DataGridView1.Rows.Cast(Of DataGridViewRow)().Count(Function(r) Not r.IsNewRow))
         End Using
+        Dim messaggio As String = Nothing
+        ChiudiMessaggio(Sub(testo) messaggio = testo)
+        Using form As Form = Program.CreaForm({"tabella", Path.Combine(Cartella, "MANCA.mdb")})
+            form.Show()
+            Application.DoEvents()
+        End Using
+        Assert.AreEqual("Si è verificato un errore durante l'accesso al database", messaggio)
     End Sub
 
     <Test>

@@ -40,7 +40,8 @@ Public Class frmTabella
             DataGridView1.DataSource = tblObretor
 
         Catch ex As Exception
-
+            MyApp.Logs.AppendError(ex, True)
+            MyApp.ShowErrorMessage("Si è verificato un errore durante l'accesso al database")
         Finally
 
             ' repo stays Nothing if the constructor threw, so it is closed and disposed only when

@@ -144,9 +144,8 @@ Module DG_FunzioniComuni
         With Combo
             .Items.Clear()
             .Items.AddRange(MatriceValori)
-            ' MaxDropDownItems accepts only 1 to 100, so an empty array or one with more than 100
-            ' items throws here.
-            .MaxDropDownItems = .Items.Count
+            ' MaxDropDownItems accepts only 1 to 100 rows.
+            .MaxDropDownItems = Math.Max(1, Math.Min(.Items.Count, 100))
             .SelectedItem = ValoreDefault
         End With
 
@@ -160,21 +159,23 @@ Module DG_FunzioniComuni
 
         ' Only values whose names start with NProcessoWexa are touched. Values of other processes
         ' in the same key are kept. A missing key makes OpenSubKey return Nothing, and the loop
-        ' throws.
-        For Each CurrentKey In My.Computer.Registry.CurrentUser.OpenSubKey(DG_VariabiliComuni.Perc).GetValueNames()
+        ' throws. The key is opened once, writable, and closed at the end.
+        Using ChiaveRegistro As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(DG_VariabiliComuni.Perc, True)
+            For Each CurrentKey In ChiaveRegistro.GetValueNames()
 
-            If CurrentKey.ToString.StartsWith(DG_VariabiliComuni.NProcessoWexa) Then
-                System.Windows.Forms.Application.DoEvents()
-                Try
-                    'Si tenta la cancellazione, ma se il valore manca si verifica un errore
-                    My.Computer.Registry.CurrentUser.OpenSubKey(DG_VariabiliComuni.Perc).DeleteValue(CurrentKey.ToString)
-                Catch
-                    'Se il valore non è presente si ricrea con valore tappo
-                    'E' necessario visto che la ScriviRegistro inizializza la chiave del registro
-                    My.Computer.Registry.CurrentUser.CreateSubKey(DG_VariabiliComuni.Perc).SetValue(CurrentKey.ToString, "")
-                End Try
-            End If
-        Next
+                If CurrentKey.ToString.StartsWith(DG_VariabiliComuni.NProcessoWexa) Then
+                    System.Windows.Forms.Application.DoEvents()
+                    Try
+                        'Si tenta la cancellazione, ma se il valore manca si verifica un errore
+                        ChiaveRegistro.DeleteValue(CurrentKey.ToString)
+                    Catch
+                        'Se il valore non è presente si ricrea con valore tappo
+                        'E' necessario visto che la ScriviRegistro inizializza la chiave del registro
+                        ChiaveRegistro.SetValue(CurrentKey.ToString, "")
+                    End Try
+                End If
+            Next
+        End Using
     End Sub
 
     ''' <summary>
@@ -186,7 +187,9 @@ Module DG_FunzioniComuni
         ' Modifica una chiave del registro di windows
         '---------------------------------------------------------------------------------------------------------
 
-        My.Computer.Registry.CurrentUser.CreateSubKey(DG_VariabiliComuni.Perc).SetValue(DG_VariabiliComuni.NProcessoWexa & Chiave, Valore)
+        Using ChiaveRegistro As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.CreateSubKey(DG_VariabiliComuni.Perc)
+            ChiaveRegistro.SetValue(DG_VariabiliComuni.NProcessoWexa & Chiave, Valore)
+        End Using
     End Sub
 
     Public Sub DG_AttendiRispostaObretor(Optional ByVal EliminaFile As Boolean = True)

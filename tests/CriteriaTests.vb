@@ -7,10 +7,10 @@ Public Class CriteriaTests
     Private Class Sonda
         Inherits BaseDAO
         Public Shared Function Creata(tabella As String) As Boolean
-            Return IsConnectionCreated(tabella)
+            Return IsConnectionCreated(tabella, "A01")
         End Function
-        Public Shared Function Connessione(tabella As String) As DatabaseManager
-            Return GetConnection(tabella, "A01")
+        Public Shared Function Connessione(tabella As String, Optional azienda As String = "A01") As DatabaseManager
+            Return GetConnection(tabella, azienda)
         End Function
     End Class
 
@@ -126,9 +126,10 @@ Public Class CriteriaTests
     End Sub
 
     <Test>
-    Public Sub OneConnectionPerTableUntilClosed()
+    Public Sub OneConnectionPerTableAndAziendaUntilClosed()
         Dim prima As DatabaseManager = Sonda.Connessione("javesta")
         Assert.AreSame(prima, Sonda.Connessione("javesta"))
+        StringAssert.Contains("\A02\javesta;", Sonda.Connessione("javesta", "A02").ConnectionString)
         BaseDAO.CloseAllConnections()
         Assert.IsFalse(Sonda.Creata("javesta"))
         Assert.AreNotSame(prima, Sonda.Connessione("javesta"))

@@ -4,7 +4,7 @@ Public Class BaseDAO
 #Region " DATA MEMBERS "
 
     ''' <summary>
-    ''' One DatabaseManager per table name, shared by every derived DAO in the process.
+    ''' One DatabaseManager per azienda and table name, shared by every derived DAO in the process.
     ''' </summary>
     Protected Shared connTable As New System.Collections.Hashtable
 
@@ -39,19 +39,19 @@ Public Class BaseDAO
     Protected Shared Function GetConnection(ByVal tableName As String, ByVal azienda As String) As DatabaseManager
         Dim db As DatabaseManager = Nothing
 
-        ' The connection string is built only on the first request for a table; later calls get
-        ' the cached instance.
-        If connTable.ContainsKey(tableName) = False Then
+        ' The connection string is built only on the first request for a table of an azienda;
+        ' later calls get the cached instance.
+        If connTable.ContainsKey(azienda & "\" & tableName) = False Then
             db = New DatabaseManager(Common.GetConnectionString(azienda, tableName), DBProviderEnum.Odbc)
-            InsertConnection(db, tableName)
+            InsertConnection(db, azienda & "\" & tableName)
         Else
-            db = CType(connTable(tableName), DatabaseManager)
+            db = CType(connTable(azienda & "\" & tableName), DatabaseManager)
         End If
 
         Return db
     End Function
-    Protected Shared Function IsConnectionCreated(ByVal tableName As String) As Boolean
-        If connTable.ContainsKey(tableName) = False Then
+    Protected Shared Function IsConnectionCreated(ByVal tableName As String, ByVal azienda As String) As Boolean
+        If connTable.ContainsKey(azienda & "\" & tableName) = False Then
             Return False
         Else
             Return True

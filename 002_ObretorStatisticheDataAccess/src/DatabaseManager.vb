@@ -255,7 +255,7 @@ Public Class DatabaseManager
     ''' </summary>
     Public Function ExecQueryReader(ByVal query As String) As Data.Common.DbDataReader
         Dim dbComm As Data.Common.DbCommand = Nothing
-        If _conn.State <> ConnectionState.Open Then
+        If _conn Is Nothing OrElse _conn.State <> ConnectionState.Open Then
             Throw New DatabaseAccessException
         End If
         Try
@@ -272,7 +272,7 @@ Public Class DatabaseManager
 
     Public Function ExecNonQuery(ByVal query As String) As Integer
         Dim dbComm As Data.Common.DbCommand = Nothing
-        If _conn.State <> ConnectionState.Open Then
+        If _conn Is Nothing OrElse _conn.State <> ConnectionState.Open Then
             Throw New DatabaseAccessException
         End If
         Try
@@ -294,7 +294,7 @@ Public Class DatabaseManager
     ''' </summary>
     Public Function ExecNonQuery(ByVal query As String, ByVal paramList() As Data.Common.DbParameter) As Integer
         Dim dbComm As Data.Common.DbCommand = Nothing
-        If _conn.State <> ConnectionState.Open Then
+        If _conn Is Nothing OrElse _conn.State <> ConnectionState.Open Then
             Throw New DatabaseAccessException
         End If
         Try
@@ -318,7 +318,7 @@ Public Class DatabaseManager
     ''' </summary>
     Public Function ExecNonQuery(ByVal query As String, ByVal trans As Data.Common.DbTransaction) As Integer
         Dim dbComm As Data.Common.DbCommand = Nothing
-        If _conn.State <> ConnectionState.Open Then
+        If _conn Is Nothing OrElse _conn.State <> ConnectionState.Open Then
             Throw New DatabaseAccessException
         End If
         Try
@@ -336,7 +336,7 @@ Public Class DatabaseManager
 
     Public Function ExecNonQuery(ByVal query As String, ByVal paramList() As Data.Common.DbParameter, ByVal trans As Data.Common.DbTransaction) As Integer
         Dim dbComm As Data.Common.DbCommand = Nothing
-        If _conn.State <> ConnectionState.Open Then
+        If _conn Is Nothing OrElse _conn.State <> ConnectionState.Open Then
             Throw New DatabaseAccessException
         End If
         Try
@@ -364,7 +364,7 @@ Public Class DatabaseManager
         Dim dbComm As Data.Common.DbCommand = Nothing
         Dim nCount As Integer
         Dim dbTrans As Data.Common.DbTransaction = Nothing
-        If _conn.State <> ConnectionState.Open Then
+        If _conn Is Nothing OrElse _conn.State <> ConnectionState.Open Then
             Throw New DatabaseAccessException
         End If
         Try
@@ -383,9 +383,10 @@ Public Class DatabaseManager
             Return 1
         Catch ex As Exception
             ' Undoes the statements already run in this batch before the error is rethrown.
-            dbTrans.Rollback()
+            If dbTrans IsNot Nothing Then dbTrans.Rollback()
             Throw New DatabaseExecQueryException(ex.ToString)
         Finally
+            If dbComm IsNot Nothing Then dbComm.Dispose()
             If dbTrans IsNot Nothing Then dbTrans.Dispose()
         End Try
     End Function
@@ -398,7 +399,7 @@ Public Class DatabaseManager
     Public Function ExecNonQueries(ByVal query() As String, ByVal trans As Data.Common.DbTransaction) As Integer
         Dim dbComm As Data.Common.DbCommand = Nothing
         Dim nCount As Integer
-        If _conn.State <> ConnectionState.Open Then
+        If _conn Is Nothing OrElse _conn.State <> ConnectionState.Open Then
             Throw New DatabaseAccessException
         End If
         Try
@@ -427,7 +428,7 @@ Public Class DatabaseManager
     Public Function ExecQueryTable(ByVal query As String, ByRef dbTable As DataTable) As Integer
         Dim dbComm As Data.Common.DbCommand = Nothing
         Dim dbAdapter As Data.Common.DbDataAdapter = Nothing
-        If _conn.State <> ConnectionState.Open Then
+        If _conn Is Nothing OrElse _conn.State <> ConnectionState.Open Then
             Throw New DatabaseAccessException
         End If
         Try
@@ -454,7 +455,7 @@ Public Class DatabaseManager
     Public Function ExecQueryValue(ByVal query As String, ByRef dbValue As Object) As Integer
         Dim dbComm As Data.Common.DbCommand = Nothing
         Dim reader As Data.Common.DbDataReader = Nothing
-        If _conn.State <> ConnectionState.Open Then
+        If _conn Is Nothing OrElse _conn.State <> ConnectionState.Open Then
             Throw New DatabaseAccessException
         End If
         Try
@@ -490,7 +491,7 @@ Public Class DatabaseManager
     Public Function ExecQueryValue(ByVal query As String, ByRef dbValue As Object, ByVal trans As Data.Common.DbTransaction) As Integer
         Dim dbComm As Data.Common.DbCommand = Nothing
         Dim reader As Data.Common.DbDataReader = Nothing
-        If _conn.State <> ConnectionState.Open Then
+        If _conn Is Nothing OrElse _conn.State <> ConnectionState.Open Then
             Throw New DatabaseAccessException
         End If
         Try
@@ -525,7 +526,7 @@ Public Class DatabaseManager
     ''' </summary>
     Public Function ExecStored(ByVal storedName As String) As Integer
         Dim dbComm As Data.Common.DbCommand = Nothing
-        If _conn.State <> ConnectionState.Open Then
+        If _conn Is Nothing OrElse _conn.State <> ConnectionState.Open Then
             Throw New DatabaseAccessException
         End If
         Try
@@ -543,7 +544,7 @@ Public Class DatabaseManager
 
     Public Function ExecStored(ByVal storedName As String, ByVal paramList() As Data.Common.DbParameter) As Integer
         Dim dbComm As Data.Common.DbCommand = Nothing
-        If _conn.State <> ConnectionState.Open Then
+        If _conn Is Nothing OrElse _conn.State <> ConnectionState.Open Then
             Throw New DatabaseAccessException
         End If
         Try
@@ -569,7 +570,7 @@ Public Class DatabaseManager
     Public Function ExecStoredTable(ByVal storedName As String, ByRef dbTable As DataTable) As Integer
         Dim dbComm As Data.Common.DbCommand = Nothing
         Dim dbAdapter As Data.Common.DbDataAdapter = Nothing
-        If _conn.State <> ConnectionState.Open Then
+        If _conn Is Nothing OrElse _conn.State <> ConnectionState.Open Then
             Throw New DatabaseAccessException
         End If
         Try
@@ -592,7 +593,7 @@ Public Class DatabaseManager
     Public Function ExecStoredTable(ByVal storedName As String, ByVal paramList() As Data.Common.DbParameter, ByRef dbTable As DataTable) As Integer
         Dim dbComm As Data.Common.DbCommand = Nothing
         Dim dbAdapter As Data.Common.DbDataAdapter = Nothing
-        If _conn.State <> ConnectionState.Open Then
+        If _conn Is Nothing OrElse _conn.State <> ConnectionState.Open Then
             Throw New DatabaseAccessException
         End If
         Try
@@ -622,7 +623,7 @@ Public Class DatabaseManager
     Public Function ExecStoredValue(ByVal storedName As String, ByRef dbValue As Object) As Integer
         Dim dbComm As Data.Common.DbCommand = Nothing
         Dim reader As Data.Common.DbDataReader = Nothing
-        If _conn.State <> ConnectionState.Open Then
+        If _conn Is Nothing OrElse _conn.State <> ConnectionState.Open Then
             Throw New DatabaseAccessException
         End If
         Try
@@ -653,7 +654,7 @@ Public Class DatabaseManager
     Public Function ExecStoredValue(ByVal storedName As String, ByVal paramList() As Data.Common.DbParameter, ByRef dbValue As Object) As Integer
         Dim dbComm As Data.Common.DbCommand = Nothing
         Dim reader As Data.Common.DbDataReader = Nothing
-        If _conn.State <> ConnectionState.Open Then
+        If _conn Is Nothing OrElse _conn.State <> ConnectionState.Open Then
             Throw New DatabaseAccessException
         End If
         Try

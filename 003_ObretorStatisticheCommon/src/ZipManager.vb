@@ -7,14 +7,14 @@ Public Class ZipManager
         Dim outStream As FileStream = Nothing
 
         Try
-            ' FileMode.Create overwrites an existing file.
-            outStream = New FileStream(destPath, FileMode.Create)
-            Dim buf As Byte() = New Byte(1024) {}
-            Dim len As Integer = inStream.Read(buf, 0, 1024)
-            While len > 0
-                outStream.Write(buf, 0, len)
-                len = inStream.Read(buf, 0, 1024)
-            End While
+                ' FileMode.Create overwrites an existing file.
+                outStream = New FileStream(destPath, FileMode.Create)
+                Dim buf As Byte() = New Byte(1024) {}
+                Dim len As Integer = inStream.Read(buf, 0, 1024)
+                While len > 0
+                    outStream.Write(buf, 0, len)
+                    len = inStream.Read(buf, 0, 1024)
+                End While
         Finally
             ' Both streams are closed even if the copy fails, so the caller gives up the
             ' input stream.
@@ -69,53 +69,56 @@ Public Class ZipManager
         End If
 
         Dim s As New ICSharpCode.SharpZipLib.Zip.ZipFile(pathZipFile)
+        Try
 
-        ' The password must be set before any entry is read.
-        If password <> "" Then
+            ' The password must be set before any entry is read.
+            If password <> "" Then
 
-            s.Password = password
+                s.Password = password
 
-        End If
-
-        ' The count covers every entry, including folder entries and those skipped below.
-        rtn = CInt(s.Count)
-
-        For Each zfile As ZipEntry In s
-
-            If HasParentSegment(zfile.Name) Then
-                Continue For
             End If
 
-            filen = System.IO.Path.GetFileName(zfile.Name)
-            dirFile = System.IO.Path.GetDirectoryName(zfile.Name)
+            ' The count covers every entry, including folder entries and those skipped below.
+            rtn = CInt(s.Count)
 
-            ' Entries with no file name, such as folder entries, produce no file.
-            If filen <> "" Then
+            For Each zfile As ZipEntry In s
 
-                If dirFile <> "" Then
-
-                    ' destPath is joined by plain concatenation, so it must end with a
-                    ' separator: "C:\out\" plus "sub" gives "C:\out\sub".
-                    If Not Directory.Exists(destPath & dirFile) Then
-                        Directory.CreateDirectory(destPath & dirFile)
-                    End If
-
-                    dirFile = dirFile & "\"
-
-                Else
-
-                    dirFile = dirFile & "\"
-
+                If HasParentSegment(zfile.Name) Then
+                    Continue For
                 End If
 
-                saveFile(s.GetInputStream(zfile), destPath & dirFile & filen)
+                filen = System.IO.Path.GetFileName(zfile.Name)
+                dirFile = System.IO.Path.GetDirectoryName(zfile.Name)
+
+                ' Entries with no file name, such as folder entries, produce no file.
+                If filen <> "" Then
+
+                    If dirFile <> "" Then
+
+                        ' destPath is joined by plain concatenation, so it must end with a
+                        ' separator: "C:\out\" plus "sub" gives "C:\out\sub".
+                        If Not Directory.Exists(destPath & dirFile) Then
+                            Directory.CreateDirectory(destPath & dirFile)
+                        End If
+
+                        dirFile = dirFile & "\"
+
+                    Else
+
+                        dirFile = dirFile & "\"
+
+                    End If
+
+                    saveFile(s.GetInputStream(zfile), destPath & dirFile & filen)
 
 
 
-            End If
-        Next
+                End If
+            Next
 
-        s.Close()
+        Finally
+            s.Close()
+        End Try
         Return rtn
 
     End Function
@@ -139,25 +142,28 @@ Public Class ZipManager
         Dim mem As New MemoryDataSource(fileData)
 
         z = ICSharpCode.SharpZipLib.Zip.ZipFile.Create(pathZipFile)
+        Try
 
-        zfile = New ZipEntry(Path.GetFileName(pathInputFile))
+            zfile = New ZipEntry(Path.GetFileName(pathInputFile))
 
-        If password <> "" Then
+            If password <> "" Then
 
-            z.Password = password
+                z.Password = password
 
-        End If
+            End If
 
-        z.BeginUpdate()
+            z.BeginUpdate()
 
-        ' Only the file name is stored, with no folder path.
-        z.Add(mem, Path.GetFileName(pathInputFile))
+            ' Only the file name is stored, with no folder path.
+            z.Add(mem, Path.GetFileName(pathInputFile))
 
 
 
-        z.CommitUpdate()
+            z.CommitUpdate()
 
-        z.Close()
+        Finally
+            z.Close()
+        End Try
         ' Returns 1 on success and 0 when the input file does not exist.
         Return 1
 

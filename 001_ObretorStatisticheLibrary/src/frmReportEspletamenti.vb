@@ -329,91 +329,92 @@ Public Class frmReportEspletamenti
     ''' <summary>
     ''' Chooses the Crystal Reports files for the report at _reportIndex. Each file name is set
     ''' together with its Report flag on the panel, so keep every pair together when you add or
-    ''' change a case. Detail, summary and chart files are set only where a report has them. Case 7
-    ''' has only a chart, and cases 11 and 12 have only a summary.
+    ''' change a case. Detail, summary and chart files are set only where a report has them.
+    ''' ereGraficoFiliali has only a chart, and erePeriodoDestClienti and ereZonaProvCli have only a
+    ''' summary.
     ''' </summary>
     Protected Overrides Sub setReportFiles()
         ' This method only assigns these fields and flags and never clears them. Any index not
         ' listed, 9 included, leaves earlier values in place. Anything that must be reset between
         ' reports has to be reset before this runs.
         Select Case _reportIndex
-            Case 0
+            Case AppConstants.EnumReportEspletamenti.ereCentroCosto
                 _reportFileDettaglio = "esp_cli_cdc.rpt"
                 DG_PannelloFiltri.ReportDettaglio = True
-            Case 1
+            Case AppConstants.EnumReportEspletamenti.erePeriodo
                 _reportFileDettaglio = "esp_periodo_periodi.rpt"
                 DG_PannelloFiltri.ReportDettaglio = True
-            Case 2
+            Case AppConstants.EnumReportEspletamenti.ereZonaProvVoucher
                 _reportFileDettaglio = "esp_zon_prv_dov.rpt"
                 _reportFileRiepilogo = "esp_zon_prv_dov_riep.rpt"
                 _reportFileGrafico = "esp_zon_prv_dov_graf.rpt"
                 DG_PannelloFiltri.ReportDettaglio = True
                 DG_PannelloFiltri.ReportRiepilogo = True
                 DG_PannelloFiltri.ReportGrafico = True
-            Case 3
+            Case AppConstants.EnumReportEspletamenti.ereCommessa
                 _reportFileDettaglio = "esp_cli_commessa.rpt"
                 DG_PannelloFiltri.ReportDettaglio = True
-            Case 4
+            Case AppConstants.EnumReportEspletamenti.ereCategoriaOperatore
                 _reportFileDettaglio = "esp_cat_ope.rpt"
                 DG_PannelloFiltri.ReportDettaglio = True
-            Case 5
+            Case AppConstants.EnumReportEspletamenti.ereZonaProvVoucherCli
                 _reportFileDettaglio = "esp_zon_prv_dov2.rpt"
                 _reportFileRiepilogo = "esp_zon_prv_dov2_riep.rpt"
                 DG_PannelloFiltri.ReportDettaglio = True
                 DG_PannelloFiltri.ReportRiepilogo = True
-            Case 6
+            Case AppConstants.EnumReportEspletamenti.ereProgrammaOperatore
                 _reportFileDettaglio = "esp_prg_ope.rpt"
                 DG_PannelloFiltri.ReportDettaglio = True
-            Case 7
+            Case AppConstants.EnumReportEspletamenti.ereGraficoFiliali
                 _reportFileGrafico = "esp_gra_filiali.rpt"
                 DG_PannelloFiltri.ReportGrafico = True
-            Case 8
+            Case AppConstants.EnumReportEspletamenti.erePeriodoCodStatistico
                 _reportFileDettaglio = "esp_periodi_stat_dett.rpt"
                 _reportFileGrafico = "esp_periodi_stat.rpt"
                 DG_PannelloFiltri.ReportDettaglio = True
                 DG_PannelloFiltri.ReportGrafico = True
-            ' There is no Case 9. The indices go straight from 8 to 10.
-            Case 10
+            ' EnumReportEspletamenti has no value 9: the indices go straight from 8 to 10.
+            Case AppConstants.EnumReportEspletamenti.ereZonaProvCliVoucher
                 _reportFileDettaglio = "esp_periodo_z_prov_cli_vo.rpt"
                 DG_PannelloFiltri.ReportDettaglio = True
-            Case 11
+            Case AppConstants.EnumReportEspletamenti.erePeriodoDestClienti
                 _reportFileRiepilogo = "esp_dest_cli_periodi.rpt"
                 DG_PannelloFiltri.ReportRiepilogo = True
-            Case 12
+            Case AppConstants.EnumReportEspletamenti.ereZonaProvCli
                 _reportFileRiepilogo = "esp_zon_prv_cli.rpt"
                 DG_PannelloFiltri.ReportRiepilogo = True
-            Case 13
+            Case AppConstants.EnumReportEspletamenti.ereAgenziaCatOperatore
                 _reportFileDettaglio = "esp_agz_cat_ope_dett.rpt"
                 _reportFileRiepilogo = "esp_agz_cat_ope.rpt"
                 _reportFileGrafico = "esp_agz_cat_ope_sint.rpt"
                 DG_PannelloFiltri.ReportDettaglio = True
                 DG_PannelloFiltri.ReportRiepilogo = True
                 DG_PannelloFiltri.ReportGrafico = True
-            Case 14
+            Case AppConstants.EnumReportEspletamenti.erePeriodoOperatore
                 _reportFileDettaglio = "esp_periodi_operatore.rpt"
                 DG_PannelloFiltri.ReportDettaglio = True
-            Case 15
+            Case AppConstants.EnumReportEspletamenti.ereCatOperatoreAgenzia
                 _reportFileDettaglio = "esp_cat_ope_agz_dett.rpt"
                 DG_PannelloFiltri.ReportDettaglio = True
-            Case 16
+            Case AppConstants.EnumReportEspletamenti.ereVendutoDest2
                 _reportFileDettaglio = "esp_dest2.rpt"
                 DG_PannelloFiltri.ReportDettaglio = True
-            Case 17
+            Case AppConstants.EnumReportEspletamenti.ereVendutoStat1
                 _reportFileDettaglio = "esp_codstat1.rpt"
                 DG_PannelloFiltri.ReportDettaglio = True
-            Case 18
+            Case AppConstants.EnumReportEspletamenti.ereVendutoStat2
                 _reportFileDettaglio = "esp_codstat2.rpt"
                 DG_PannelloFiltri.ReportDettaglio = True
-            Case 19
+            Case AppConstants.EnumReportEspletamenti.ereVendutoSta1Stat2
                 _reportFileDettaglio = "esp_codstat1stat2.rpt"
                 DG_PannelloFiltri.ReportDettaglio = True
-            Case 20
+            Case AppConstants.EnumReportEspletamenti.erePeriodoOpNetwork
                 _reportFileDettaglio = "esp_periodi_op_Net.rpt"
                 DG_PannelloFiltri.ReportDettaglio = True
-            Case 21
+            Case AppConstants.EnumReportEspletamenti.erePresenzeMese
                 _reportFileDettaglio = "esp_mese.rpt"
                 DG_PannelloFiltri.ReportDettaglio = True
-            Case 22
+            Case AppConstants.EnumReportEspletamenti.ereTipoBt
                 _reportFileDettaglio = "esp_tipoBT.rpt"
                 DG_PannelloFiltri.ReportDettaglio = True
         End Select

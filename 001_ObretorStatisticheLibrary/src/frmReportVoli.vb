@@ -110,12 +110,12 @@ Public Class frmReportVoli
 
             ' Only the detail layout exists here, so _reportFileRiepilogo is left unset and only
             ' ReportDettaglio is enabled.
-            Case 3000
+            Case AppConstants.EnumReportTop.ertOrdinamentoData
                 _reportFileDettaglio = "top_voli_data.rpt"
                 'in questo caso il report ha solo il livello dettaglio, altrimenti andrebbe impostato _reportFileRiepilogo
                 DG_PannelloFiltri.ReportDettaglio = True
 
-            Case 3001
+            Case AppConstants.EnumReportTop.ertOrdinamentoOperatoreServizio
                 'operazioni per servizio
                 _reportFileDettaglio = "top_voli_ope_servizio.rpt"
                 _reportFileRiepilogo = "top_voli_ope_servizio_riep.rpt"

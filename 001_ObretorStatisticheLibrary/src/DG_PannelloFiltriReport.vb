@@ -217,7 +217,7 @@ Public Class DG_PannelloFiltriReport
                 .Items.Add(StT.NomeFiltro)
                 ' A filter is preselected when its NomeComboDefault equals the control's Name,
                 ' such as "DG_ControlloFiltro3". If several match, the last one wins.
-                If StT.NomeComboDefault = CType(Combo.Parent, DG_ControlloFiltro).Name Then
+                If StT.NomeComboDefault = DG_Controllo.Name Then
                     .SelectedItem = StT.NomeFiltro
                 End If
             Next

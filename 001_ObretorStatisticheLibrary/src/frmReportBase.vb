@@ -35,8 +35,6 @@ Public Class frmReportBase
     'FUNZIONI
     Protected Function convertiData(ByVal sourceDate As Date, Optional ByVal AnnoPrec As Boolean = False) As String
         Dim anno As Integer
-        Dim mese As Integer
-        Dim giorno As Integer
 
         If AnnoPrec Then
 

@@ -514,7 +514,6 @@ Public Class frmReportBiglietti
         ' The panel has already doubled each single quote, so the typed prefix sits inside the
         ' quoted SQL literals below as it is. A lone "." asks for no prefix, as an empty text does.
         If RicercaConPuntino = "." Then RicercaConPuntino = ""
-        Dim ricercaSql As String = RicercaConPuntino
         ' Inside this handler, FormRicerca is the ByRef parameter, which shadows the WithEvents
         ' field of the same name. The grid is parented to the form passed in by the event.
         GrigliaDestinazione.Parent = FormRicerca
@@ -530,7 +529,7 @@ Public Class frmReportBiglietti
                     ' by ten Z characters. For example, "AZ" gives between 'AZ' and
                     ' 'AZZZZZZZZZZZ', so "AZ123" falls inside the range.
                     GrigliaDestinazione.SetSqlString = "SELECT DISTINCT(cmp) AS Compagnia, [descr cmp] AS Descrizione FROM obretor " _
-                        & "where cmp  between '" & ricercaSql & "' and '" & ricercaSql & "ZZZZZZZZZZ' " _
+                        & "where cmp  between '" & RicercaConPuntino & "' and '" & RicercaConPuntino & "ZZZZZZZZZZ' " _
                         & "ORDER BY cmp"
                 End If
 
@@ -541,7 +540,7 @@ Public Class frmReportBiglietti
                 If RicercaConPuntino = "" Then
                     GrigliaDestinazione.SetSqlString = "SELECT DISTINCT Gruppo, [descr gruppo] FROM obretor ORDER BY gruppo"
                 Else
-                    GrigliaDestinazione.SetSqlString = "SELECT DISTINCT Gruppo, [descr gruppo] as Descrizione FROM obretor where gruppo between '" & ricercaSql & "' and '" & ricercaSql & "ZZZZZZZZZZ' ORDER BY gruppo"
+                    GrigliaDestinazione.SetSqlString = "SELECT DISTINCT Gruppo, [descr gruppo] as Descrizione FROM obretor where gruppo between '" & RicercaConPuntino & "' and '" & RicercaConPuntino & "ZZZZZZZZZZ' ORDER BY gruppo"
                 End If
 
             Case CmbCliente
@@ -549,7 +548,7 @@ Public Class frmReportBiglietti
                 If RicercaConPuntino = "" Then
                     GrigliaDestinazione.SetSqlString = "SELECT DISTINCT Cliente FROM OBRETOR ORDER BY Cliente"
                 Else
-                    GrigliaDestinazione.SetSqlString = "SELECT DISTINCT Cliente FROM OBRETOR WHERE cliente between '" & ricercaSql & "' and '" & ricercaSql & "ZZZZZZZZZZ' ORDER BY Cliente"
+                    GrigliaDestinazione.SetSqlString = "SELECT DISTINCT Cliente FROM OBRETOR WHERE cliente between '" & RicercaConPuntino & "' and '" & RicercaConPuntino & "ZZZZZZZZZZ' ORDER BY Cliente"
                 End If
 
             Case CmbCategoria
@@ -557,7 +556,7 @@ Public Class frmReportBiglietti
                 If RicercaConPuntino = "" Then
                     GrigliaDestinazione.SetSqlString = "SELECT DISTINCT cat FROM OBRETOR ORDER BY cat"
                 Else
-                    GrigliaDestinazione.SetSqlString = "SELECT DISTINCT cat FROM OBRETOR WHERE cat between '" & ricercaSql & "' and '" & ricercaSql & "ZZZZZZZZZZ' ORDER BY cat"
+                    GrigliaDestinazione.SetSqlString = "SELECT DISTINCT cat FROM OBRETOR WHERE cat between '" & RicercaConPuntino & "' and '" & RicercaConPuntino & "ZZZZZZZZZZ' ORDER BY cat"
                 End If
 
             Case CmbZona
@@ -565,7 +564,7 @@ Public Class frmReportBiglietti
                 If RicercaConPuntino = "" Then
                     GrigliaDestinazione.SetSqlString = "SELECT DISTINCT zona FROM OBRETOR ORDER BY zona"
                 Else
-                    GrigliaDestinazione.SetSqlString = "SELECT DISTINCT zona FROM OBRETOR WHERE zona between '" & ricercaSql & "' and '" & ricercaSql & "ZZZZZZZZZZ' ORDER BY zona"
+                    GrigliaDestinazione.SetSqlString = "SELECT DISTINCT zona FROM OBRETOR WHERE zona between '" & RicercaConPuntino & "' and '" & RicercaConPuntino & "ZZZZZZZZZZ' ORDER BY zona"
                 End If
 
             Case CmbAttivita
@@ -573,7 +572,7 @@ Public Class frmReportBiglietti
                 If RicercaConPuntino = "" Then
                     GrigliaDestinazione.SetSqlString = "SELECT DISTINCT att FROM OBRETOR ORDER BY att"
                 Else
-                    GrigliaDestinazione.SetSqlString = "SELECT DISTINCT att FROM OBRETOR WHERE att between '" & ricercaSql & "' and '" & ricercaSql & "ZZZZZZZZZZ' ORDER BY att"
+                    GrigliaDestinazione.SetSqlString = "SELECT DISTINCT att FROM OBRETOR WHERE att between '" & RicercaConPuntino & "' and '" & RicercaConPuntino & "ZZZZZZZZZZ' ORDER BY att"
                 End If
 
             Case CmbNominativo
@@ -581,7 +580,7 @@ Public Class frmReportBiglietti
                 If RicercaConPuntino = "" Then
                     GrigliaDestinazione.SetSqlString = "SELECT DISTINCT Nominativo FROM OBRETOR ORDER BY Nominativo"
                 Else
-                    GrigliaDestinazione.SetSqlString = "SELECT DISTINCT Nominativo FROM OBRETOR WHERE Nominativo between '" & ricercaSql & "' and '" & ricercaSql & "ZZZZZZZZZZ' ORDER BY Nominativo"
+                    GrigliaDestinazione.SetSqlString = "SELECT DISTINCT Nominativo FROM OBRETOR WHERE Nominativo between '" & RicercaConPuntino & "' and '" & RicercaConPuntino & "ZZZZZZZZZZ' ORDER BY Nominativo"
                 End If
 
             Case CmbAreaDest
@@ -590,7 +589,7 @@ Public Class frmReportBiglietti
                 If RicercaConPuntino = "" Then
                     GrigliaDestinazione.SetSqlString = "SELECT DISTINCT Area, [area descriz] FROM OBRETOR ORDER BY Area"
                 Else
-                    GrigliaDestinazione.SetSqlString = "SELECT DISTINCT Area, [area descriz] FROM OBRETOR WHERE Area between '" & ricercaSql & "' and '" & ricercaSql & "ZZZZZZZZZZ' ORDER BY Area"
+                    GrigliaDestinazione.SetSqlString = "SELECT DISTINCT Area, [area descriz] FROM OBRETOR WHERE Area between '" & RicercaConPuntino & "' and '" & RicercaConPuntino & "ZZZZZZZZZZ' ORDER BY Area"
                 End If
 
             Case CmbFiliale
@@ -599,7 +598,7 @@ Public Class frmReportBiglietti
                 If RicercaConPuntino = "" Then
                     GrigliaDestinazione.SetSqlString = "SELECT DISTINCT Filiale, [descr filiale] FROM OBRETOR ORDER BY Filiale"
                 Else
-                    GrigliaDestinazione.SetSqlString = "SELECT DISTINCT Filiale, [descr filiale] FROM OBRETOR WHERE filiale between '" & ricercaSql & "' and '" & ricercaSql & "ZZZZZZZZZZ' ORDER BY Filiale"
+                    GrigliaDestinazione.SetSqlString = "SELECT DISTINCT Filiale, [descr filiale] FROM OBRETOR WHERE filiale between '" & RicercaConPuntino & "' and '" & RicercaConPuntino & "ZZZZZZZZZZ' ORDER BY Filiale"
                 End If
 
             Case CmbSettore
@@ -607,7 +606,7 @@ Public Class frmReportBiglietti
                 If RicercaConPuntino = "" Then
                     GrigliaDestinazione.SetSqlString = "SELECT DISTINCT Settore FROM OBRETOR ORDER BY Settore"
                 Else
-                    GrigliaDestinazione.SetSqlString = "SELECT DISTINCT Settore FROM OBRETOR WHERE settore between '" & ricercaSql & "' and '" & ricercaSql & "ZZZZZZZZZZ' ORDER BY Settore"
+                    GrigliaDestinazione.SetSqlString = "SELECT DISTINCT Settore FROM OBRETOR WHERE settore between '" & RicercaConPuntino & "' and '" & RicercaConPuntino & "ZZZZZZZZZZ' ORDER BY Settore"
                 End If
 
             Case CmbNsReferente
@@ -615,7 +614,7 @@ Public Class frmReportBiglietti
                 If RicercaConPuntino = "" Then
                     GrigliaDestinazione.SetSqlString = "SELECT DISTINCT [ns ref] FROM OBRETOR ORDER BY [ns ref]"
                 Else
-                    GrigliaDestinazione.SetSqlString = "SELECT DISTINCT [ns ref] FROM OBRETOR WHERE [ns ref] between '" & ricercaSql & "' and '" & ricercaSql & "ZZZZZZZZZZ' ORDER BY [ns ref]"
+                    GrigliaDestinazione.SetSqlString = "SELECT DISTINCT [ns ref] FROM OBRETOR WHERE [ns ref] between '" & RicercaConPuntino & "' and '" & RicercaConPuntino & "ZZZZZZZZZZ' ORDER BY [ns ref]"
                 End If
 
             Case CmbDest
@@ -626,7 +625,7 @@ Public Class frmReportBiglietti
                     ' prefix typed by the user therefore narrows by code, not by city.
                     GrigliaDestinazione.SetSqlString = "SELECT DISTINCT [dest], [dest citta] FROM OBRETOR ORDER BY [dest citta]"
                 Else
-                    GrigliaDestinazione.SetSqlString = "SELECT DISTINCT [dest], [dest citta] FROM OBRETOR WHERE [dest] between '" & ricercaSql & "' and '" & ricercaSql & "ZZZZZZZZZZ' ORDER BY [dest citta]"
+                    GrigliaDestinazione.SetSqlString = "SELECT DISTINCT [dest], [dest citta] FROM OBRETOR WHERE [dest] between '" & RicercaConPuntino & "' and '" & RicercaConPuntino & "ZZZZZZZZZZ' ORDER BY [dest citta]"
                 End If
 
             Case CmbClasse
@@ -635,7 +634,7 @@ Public Class frmReportBiglietti
                 If RicercaConPuntino = "" Then
                     GrigliaDestinazione.SetSqlString = "SELECT DISTINCT [classe] FROM OBRETOR ORDER BY [classe]"
                 Else
-                    GrigliaDestinazione.SetSqlString = "SELECT DISTINCT [classe] FROM OBRETOR WHERE [classe] between '" & ricercaSql & "' and '" & ricercaSql & "ZZZZZZZZZZ' ORDER BY [classe]"
+                    GrigliaDestinazione.SetSqlString = "SELECT DISTINCT [classe] FROM OBRETOR WHERE [classe] between '" & RicercaConPuntino & "' and '" & RicercaConPuntino & "ZZZZZZZZZZ' ORDER BY [classe]"
                 End If
 
             Case CmbTipoTreno
@@ -644,7 +643,7 @@ Public Class frmReportBiglietti
                 If RicercaConPuntino = "" Then
                     GrigliaDestinazione.SetSqlString = "SELECT DISTINCT [tipo treno] FROM OBRETOR ORDER BY [tipo treno]"
                 Else
-                    GrigliaDestinazione.SetSqlString = "SELECT DISTINCT [tipo treno] FROM OBRETOR WHERE [tipo treno] between '" & ricercaSql & "' and '" & ricercaSql & "ZZZZZZZZZZ' ORDER BY [tipo treno]"
+                    GrigliaDestinazione.SetSqlString = "SELECT DISTINCT [tipo treno] FROM OBRETOR WHERE [tipo treno] between '" & RicercaConPuntino & "' and '" & RicercaConPuntino & "ZZZZZZZZZZ' ORDER BY [tipo treno]"
                 End If
 
         End Select

@@ -75,7 +75,7 @@ Public Class frmReportPratiche
         ' The captions must match those registered in creaPannelloFiltri character for character,
         ' accents and apostrophes included. A caption with no case falls through to the empty
         ' return at the end.
-        Select Case CType(ctrlFiltro, DG_ControlloFiltro).DG_Cmb_Filtro.Text
+        Select Case ctrlFiltro.DG_Cmb_Filtro.Text
             Case "Data pratica"
                 ' Both text boxes are passed, so each filter is a From/To range on the named field
                 ' rather than a single value.
@@ -366,7 +366,6 @@ Public Class frmReportPratiche
         Dim res As Integer = 0
         ' The panel has already doubled each single quote (ab'c comes as ab''c), so the typed text
         ' sits inside the quoted SQL literals below as it is.
-        Dim ricercaSql As String = RicercaConPuntino
         ' The grid is parented to the search form passed in by the panel, so it appears there and
         ' not on this report screen.
         GD.Parent = FormRicerca
@@ -384,7 +383,7 @@ Public Class frmReportPratiche
                     ' match. For example, "ROM" keeps "ROMA" and "ROMAGNA", both of which sort
                     ' between "ROM" and "ROMZZZZZZZZZZZ". A value that sorts above that upper
                     ' bound is left out even if it starts with the prefix.
-                    GD.SetSqlString = "SELECT DISTINCT Agenzia  FROM OBRETOR WHERE Agenzia between '" + ricercaSql + "' and '" + ricercaSql + "ZZZZZZZZZZZ' ORDER BY Agenzia"
+                    GD.SetSqlString = "SELECT DISTINCT Agenzia  FROM OBRETOR WHERE Agenzia between '" + RicercaConPuntino + "' and '" + RicercaConPuntino + "ZZZZZZZZZZZ' ORDER BY Agenzia"
                 End If
             Case "Promotore Pratica"
                 GD.DG_AggiungiColonna("Promotore Pratica", "Promotore Pratica", "String", True, 0, False, False, False, True, "BOTTONE")
@@ -392,7 +391,7 @@ Public Class frmReportPratiche
                     ' Column names containing spaces are wrapped in square brackets in the SQL.
                     GD.SetSqlString = "SELECT DISTINCT [Promotore Pratica]  FROM OBRETOR ORDER BY [Promotore Pratica]"
                 Else
-                    GD.SetSqlString = "SELECT DISTINCT [Promotore Pratica]  FROM OBRETOR WHERE [Promotore Pratica] between '" + ricercaSql + "' and '" + ricercaSql + "ZZZZZZZZZZZ' ORDER BY [Promotore Pratica]"
+                    GD.SetSqlString = "SELECT DISTINCT [Promotore Pratica]  FROM OBRETOR WHERE [Promotore Pratica] between '" + RicercaConPuntino + "' and '" + RicercaConPuntino + "ZZZZZZZZZZZ' ORDER BY [Promotore Pratica]"
                 End If
             Case "Gruppo/Network"
                 ' Code-plus-description lookups add a second, "NO" column for the description. The
@@ -404,14 +403,14 @@ Public Class frmReportPratiche
                 If RicercaConPuntino = "" Then
                     GD.SetSqlString = "SELECT DISTINCT gruppo, [Descr gruppo]  FROM OBRETOR ORDER BY gruppo"
                 Else
-                    GD.SetSqlString = "SELECT DISTINCT gruppo, [Descr gruppo]  FROM OBRETOR WHERE gruppo between '" + ricercaSql + "' and '" + ricercaSql + "ZZZZZZZZZZZ' ORDER BY gruppo"
+                    GD.SetSqlString = "SELECT DISTINCT gruppo, [Descr gruppo]  FROM OBRETOR WHERE gruppo between '" + RicercaConPuntino + "' and '" + RicercaConPuntino + "ZZZZZZZZZZZ' ORDER BY gruppo"
                 End If
             Case "Cliente"
                 GD.DG_AggiungiColonna("Cliente", "Cliente", "String", True, 0, False, False, False, True, "BOTTONE")
                 If RicercaConPuntino = "" Then
                     GD.SetSqlString = "SELECT DISTINCT Cliente FROM OBRETOR ORDER BY Cliente"
                 Else
-                    GD.SetSqlString = "SELECT DISTINCT Cliente FROM OBRETOR WHERE Cliente between '" + ricercaSql + "' and '" + ricercaSql + "ZZZZZZZZZZZ' ORDER BY Cliente"
+                    GD.SetSqlString = "SELECT DISTINCT Cliente FROM OBRETOR WHERE Cliente between '" + RicercaConPuntino + "' and '" + RicercaConPuntino + "ZZZZZZZZZZZ' ORDER BY Cliente"
                 End If
             Case "Categoria"
                 GD.DG_AggiungiColonna("Cat", "Categoria", "String", True, 0, False, False, False, True, "BOTTONE")
@@ -419,7 +418,7 @@ Public Class frmReportPratiche
                 If RicercaConPuntino = "" Then
                     GD.SetSqlString = "SELECT DISTINCT Cat, [descr cat] FROM OBRETOR ORDER BY Cat"
                 Else
-                    GD.SetSqlString = "SELECT DISTINCT Cat, [descr cat] FROM OBRETOR WHERE Cat between '" + ricercaSql + "' and '" + ricercaSql + "ZZZZZZZZZZZ' ORDER BY Cat"
+                    GD.SetSqlString = "SELECT DISTINCT Cat, [descr cat] FROM OBRETOR WHERE Cat between '" + RicercaConPuntino + "' and '" + RicercaConPuntino + "ZZZZZZZZZZZ' ORDER BY Cat"
                 End If
             Case "Zona"
                 GD.DG_AggiungiColonna("Zona", "Zona", "String", True, 0, False, False, False, True, "BOTTONE")
@@ -427,7 +426,7 @@ Public Class frmReportPratiche
                 If RicercaConPuntino = "" Then
                     GD.SetSqlString = "SELECT DISTINCT Zona, [descr zona] FROM OBRETOR ORDER BY Zona"
                 Else
-                    GD.SetSqlString = "SELECT DISTINCT Zona, [descr zona] FROM OBRETOR WHERE Zona between '" + ricercaSql + "' and '" + ricercaSql + "ZZZZZZZZZZZ' ORDER BY Zona"
+                    GD.SetSqlString = "SELECT DISTINCT Zona, [descr zona] FROM OBRETOR WHERE Zona between '" + RicercaConPuntino + "' and '" + RicercaConPuntino + "ZZZZZZZZZZZ' ORDER BY Zona"
                 End If
             Case "Attività"
                 GD.DG_AggiungiColonna("Att", "Attività", "String", True, 0, False, False, False, True, "BOTTONE")
@@ -435,7 +434,7 @@ Public Class frmReportPratiche
                 If RicercaConPuntino = "" Then
                     GD.SetSqlString = "SELECT DISTINCT Att, [descr att] FROM OBRETOR ORDER BY Att"
                 Else
-                    GD.SetSqlString = "SELECT DISTINCT Att, [descr att] FROM OBRETOR WHERE att between '" + ricercaSql + "' and '" + ricercaSql + "ZZZZZZZZZZZ' ORDER BY Att"
+                    GD.SetSqlString = "SELECT DISTINCT Att, [descr att] FROM OBRETOR WHERE att between '" + RicercaConPuntino + "' and '" + RicercaConPuntino + "ZZZZZZZZZZZ' ORDER BY Att"
                 End If
             Case "Cod.Statistico 1"
                 GD.DG_AggiungiColonna("Stat", "Cod Statistico 1", "String", True, 0, False, False, False, True, "BOTTONE")
@@ -443,7 +442,7 @@ Public Class frmReportPratiche
                 If RicercaConPuntino = "" Then
                     GD.SetSqlString = "SELECT DISTINCT Stat, [descr stat] FROM OBRETOR ORDER BY Stat"
                 Else
-                    GD.SetSqlString = "SELECT DISTINCT Stat, [descr stat] FROM OBRETOR WHERE stat between '" + ricercaSql + "' and '" + ricercaSql + "ZZZZZZZZZZZ' ORDER BY Stat"
+                    GD.SetSqlString = "SELECT DISTINCT Stat, [descr stat] FROM OBRETOR WHERE stat between '" + RicercaConPuntino + "' and '" + RicercaConPuntino + "ZZZZZZZZZZZ' ORDER BY Stat"
                 End If
             Case "Cod.Stat. 1 - Rag.1"
                 GD.DG_AggiungiColonna("Rag1", "Cod Sattistico Rag1", "String", True, 0, False, False, False, True, "BOTTONE")
@@ -451,7 +450,7 @@ Public Class frmReportPratiche
                 If RicercaConPuntino = "" Then
                     GD.SetSqlString = "SELECT DISTINCT Rag1, [des raggruppamento1] FROM OBRETOR ORDER BY Rag1"
                 Else
-                    GD.SetSqlString = "SELECT DISTINCT Rag1, [des raggruppamento1] FROM OBRETOR WHERE rag1 between '" + ricercaSql + "' and '" + ricercaSql + "ZZZZZZZZZZZ' ORDER BY Rag1"
+                    GD.SetSqlString = "SELECT DISTINCT Rag1, [des raggruppamento1] FROM OBRETOR WHERE rag1 between '" + RicercaConPuntino + "' and '" + RicercaConPuntino + "ZZZZZZZZZZZ' ORDER BY Rag1"
                 End If
             Case "Cod.Stat. 1 - Rag.2"
                 GD.DG_AggiungiColonna("rag2", "Cod Statistico Rag2", "String", True, 0, False, False, False, True, "BOTTONE")
@@ -459,7 +458,7 @@ Public Class frmReportPratiche
                 If RicercaConPuntino = "" Then
                     GD.SetSqlString = "SELECT DISTINCT Rag2, [des raggruppamento2] FROM OBRETOR ORDER BY Rag2"
                 Else
-                    GD.SetSqlString = "SELECT DISTINCT Rag2, [des raggruppamento2] FROM OBRETOR WHERE rag2 between '" + ricercaSql + "' and '" + ricercaSql + "ZZZZZZZZZZZ' ORDER BY Rag2"
+                    GD.SetSqlString = "SELECT DISTINCT Rag2, [des raggruppamento2] FROM OBRETOR WHERE rag2 between '" + RicercaConPuntino + "' and '" + RicercaConPuntino + "ZZZZZZZZZZZ' ORDER BY Rag2"
                 End If
             Case "Cod.Stat. 1 - Rag.3"
                 GD.DG_AggiungiColonna("Rag3", "Cod Statistico Rag3", "String", True, 0, False, False, False, True, "BOTTONE")
@@ -467,7 +466,7 @@ Public Class frmReportPratiche
                 If RicercaConPuntino = "" Then
                     GD.SetSqlString = "SELECT DISTINCT Rag3, [des raggruppamento3] FROM OBRETOR ORDER BY Rag3"
                 Else
-                    GD.SetSqlString = "SELECT DISTINCT Rag3, [des raggruppamento3] FROM OBRETOR WHERE rag3 between '" + ricercaSql + "' and '" + ricercaSql + "ZZZZZZZZZZZ' ORDER BY Rag3"
+                    GD.SetSqlString = "SELECT DISTINCT Rag3, [des raggruppamento3] FROM OBRETOR WHERE rag3 between '" + RicercaConPuntino + "' and '" + RicercaConPuntino + "ZZZZZZZZZZZ' ORDER BY Rag3"
                 End If
             Case "Cod.Stat. 1 - Rag.4"
                 GD.DG_AggiungiColonna("Rag4", "Cod Statistico Rag4", "String", True, 0, False, False, False, True, "BOTTONE")
@@ -475,7 +474,7 @@ Public Class frmReportPratiche
                 If RicercaConPuntino = "" Then
                     GD.SetSqlString = "SELECT DISTINCT Rag4, [des raggruppamento4] FROM OBRETOR ORDER BY Rag4"
                 Else
-                    GD.SetSqlString = "SELECT DISTINCT Rag4, [des raggruppamento4] FROM OBRETOR WHERE rag4 between '" + ricercaSql + "' and '" + ricercaSql + "ZZZZZZZZZZZ' ORDER BY Rag4"
+                    GD.SetSqlString = "SELECT DISTINCT Rag4, [des raggruppamento4] FROM OBRETOR WHERE rag4 between '" + RicercaConPuntino + "' and '" + RicercaConPuntino + "ZZZZZZZZZZZ' ORDER BY Rag4"
                 End If
             Case "Cod.Statistico 2"
                 GD.DG_AggiungiColonna("Stat2", "Cod Statistico 2", "String", True, 0, False, False, False, True, "BOTTONE")
@@ -483,7 +482,7 @@ Public Class frmReportPratiche
                 If RicercaConPuntino = "" Then
                     GD.SetSqlString = "SELECT DISTINCT Stat2, [descr stat2] FROM OBRETOR ORDER BY Stat2"
                 Else
-                    GD.SetSqlString = "SELECT DISTINCT Stat2, [descr stat2] FROM OBRETOR WHERE stat2 between '" + ricercaSql + "' and '" + ricercaSql + "ZZZZZZZZZZZ' ORDER BY Stat2"
+                    GD.SetSqlString = "SELECT DISTINCT Stat2, [descr stat2] FROM OBRETOR WHERE stat2 between '" + RicercaConPuntino + "' and '" + RicercaConPuntino + "ZZZZZZZZZZZ' ORDER BY Stat2"
                 End If
             Case "Cod.Statistico 3"
                 GD.DG_AggiungiColonna("Stat3", "Cod Statistico 3", "String", True, 0, False, False, False, True, "BOTTONE")
@@ -491,7 +490,7 @@ Public Class frmReportPratiche
                 If RicercaConPuntino = "" Then
                     GD.SetSqlString = "SELECT DISTINCT Stat3, [descr stat3] FROM OBRETOR ORDER BY Stat3"
                 Else
-                    GD.SetSqlString = "SELECT DISTINCT Stat3, [descr stat3] FROM OBRETOR WHERE stat3 between '" + ricercaSql + "' and '" + ricercaSql + "ZZZZZZZZZZZ' ORDER BY Stat3"
+                    GD.SetSqlString = "SELECT DISTINCT Stat3, [descr stat3] FROM OBRETOR WHERE stat3 between '" + RicercaConPuntino + "' and '" + RicercaConPuntino + "ZZZZZZZZZZZ' ORDER BY Stat3"
                 End If
             Case "Cod.Statistico 4"
                 GD.DG_AggiungiColonna("Stat4", "Cod Statistico 4", "String", True, 0, False, False, False, True, "BOTTONE")
@@ -499,7 +498,7 @@ Public Class frmReportPratiche
                 If RicercaConPuntino = "" Then
                     GD.SetSqlString = "SELECT DISTINCT Stat4, [descr stat4] FROM OBRETOR ORDER BY Stat4"
                 Else
-                    GD.SetSqlString = "SELECT DISTINCT Stat4, [descr stat4] FROM OBRETOR WHERE stat4 between '" + ricercaSql + "' and '" + ricercaSql + "ZZZZZZZZZZZ' ORDER BY Stat4"
+                    GD.SetSqlString = "SELECT DISTINCT Stat4, [descr stat4] FROM OBRETOR WHERE stat4 between '" + RicercaConPuntino + "' and '" + RicercaConPuntino + "ZZZZZZZZZZZ' ORDER BY Stat4"
                 End If
             Case "Cod.Statistico 5"
                 GD.DG_AggiungiColonna("Stat5", "Cod Statistico 5", "String", True, 0, False, False, False, True, "BOTTONE")
@@ -507,7 +506,7 @@ Public Class frmReportPratiche
                 If RicercaConPuntino = "" Then
                     GD.SetSqlString = "SELECT DISTINCT Stat5, [descr stat5] FROM OBRETOR ORDER BY Stat5"
                 Else
-                    GD.SetSqlString = "SELECT DISTINCT Stat5, [descr stat5] FROM OBRETOR WHERE stat5 between '" + ricercaSql + "' and '" + ricercaSql + "ZZZZZZZZZZZ' ORDER BY Stat5"
+                    GD.SetSqlString = "SELECT DISTINCT Stat5, [descr stat5] FROM OBRETOR WHERE stat5 between '" + RicercaConPuntino + "' and '" + RicercaConPuntino + "ZZZZZZZZZZZ' ORDER BY Stat5"
                 End If
             Case "Cod.Statistico 6"
                 GD.DG_AggiungiColonna("Stat6", "Cod Statistico 6", "String", True, 0, False, False, False, True, "BOTTONE")
@@ -515,42 +514,42 @@ Public Class frmReportPratiche
                 If RicercaConPuntino = "" Then
                     GD.SetSqlString = "SELECT DISTINCT Stat6, [descr stat6] FROM OBRETOR ORDER BY Stat6"
                 Else
-                    GD.SetSqlString = "SELECT DISTINCT Stat6, [descr stat6] FROM OBRETOR WHERE stat6 between '" + ricercaSql + "' and '" + ricercaSql + "ZZZZZZZZZZZ' ORDER BY Stat6"
+                    GD.SetSqlString = "SELECT DISTINCT Stat6, [descr stat6] FROM OBRETOR WHERE stat6 between '" + RicercaConPuntino + "' and '" + RicercaConPuntino + "ZZZZZZZZZZZ' ORDER BY Stat6"
                 End If
             Case "Nazione"
                 GD.DG_AggiungiColonna("Nazione", "Nazione", "String", True, 0, False, False, False, True, "BOTTONE")
                 If RicercaConPuntino = "" Then
                     GD.SetSqlString = "SELECT DISTINCT Nazione FROM OBRETOR ORDER BY Nazione"
                 Else
-                    GD.SetSqlString = "SELECT DISTINCT Nazione FROM OBRETOR WHERE Nazione between '" + ricercaSql + "' and '" + ricercaSql + "ZZZZZZZZZZZ' ORDER BY Nazione"
+                    GD.SetSqlString = "SELECT DISTINCT Nazione FROM OBRETOR WHERE Nazione between '" + RicercaConPuntino + "' and '" + RicercaConPuntino + "ZZZZZZZZZZZ' ORDER BY Nazione"
                 End If
             Case "Filiale"
                 GD.DG_AggiungiColonna("Filiale", "Filiale", "String", True, 0, False, False, False, True, "BOTTONE")
                 If RicercaConPuntino = "" Then
                     GD.SetSqlString = "SELECT DISTINCT Filiale FROM OBRETOR ORDER BY Filiale"
                 Else
-                    GD.SetSqlString = "SELECT DISTINCT Filiale FROM OBRETOR WHERE Filiale between '" + ricercaSql + "' and '" + ricercaSql + "ZZZZZZZZZZZ' ORDER BY Filiale"
+                    GD.SetSqlString = "SELECT DISTINCT Filiale FROM OBRETOR WHERE Filiale between '" + RicercaConPuntino + "' and '" + RicercaConPuntino + "ZZZZZZZZZZZ' ORDER BY Filiale"
                 End If
             Case "Settore"
                 GD.DG_AggiungiColonna("Settore", "Settore", "String", True, 0, False, False, False, True, "BOTTONE")
                 If RicercaConPuntino = "" Then
                     GD.SetSqlString = "SELECT DISTINCT Settore FROM OBRETOR ORDER BY Settore"
                 Else
-                    GD.SetSqlString = "SELECT DISTINCT Settore FROM OBRETOR WHERE settore between '" + ricercaSql + "' and '" + ricercaSql + "ZZZZZZZZZZZ' ORDER BY Settore"
+                    GD.SetSqlString = "SELECT DISTINCT Settore FROM OBRETOR WHERE settore between '" + RicercaConPuntino + "' and '" + RicercaConPuntino + "ZZZZZZZZZZZ' ORDER BY Settore"
                 End If
             Case "Utente"
                 GD.DG_AggiungiColonna("Utente", "Utente", "String", True, 0, False, False, False, True, "BOTTONE")
                 If RicercaConPuntino = "" Then
                     GD.SetSqlString = "SELECT DISTINCT Utente FROM OBRETOR ORDER BY Utente"
                 Else
-                    GD.SetSqlString = "SELECT DISTINCT Utente FROM OBRETOR WHERE utente between '" + ricercaSql + "' and '" + ricercaSql + "ZZZZZZZZZZZ' ORDER BY Utente"
+                    GD.SetSqlString = "SELECT DISTINCT Utente FROM OBRETOR WHERE utente between '" + RicercaConPuntino + "' and '" + RicercaConPuntino + "ZZZZZZZZZZZ' ORDER BY Utente"
                 End If
             Case "Programma"
                 GD.DG_AggiungiColonna("programma", "programma", "String", True, 0, False, False, False, True, "BOTTONE")
                 If RicercaConPuntino = "" Then
                     GD.SetSqlString = "SELECT DISTINCT programma FROM OBRETOR ORDER BY programma"
                 Else
-                    GD.SetSqlString = "SELECT DISTINCT programma FROM OBRETOR WHERE programma between '" + ricercaSql + "' and '" + ricercaSql + "ZZZZZZZZZZZ' ORDER BY programma"
+                    GD.SetSqlString = "SELECT DISTINCT programma FROM OBRETOR WHERE programma between '" + RicercaConPuntino + "' and '" + RicercaConPuntino + "ZZZZZZZZZZZ' ORDER BY programma"
                 End If
             Case "Destinazione"
                 GD.DG_AggiungiColonna("dest", "destinazione", "String", True, 0, False, False, False, True, "BOTTONE")
@@ -558,14 +557,14 @@ Public Class frmReportPratiche
                 If RicercaConPuntino = "" Then
                     GD.SetSqlString = "SELECT DISTINCT dest, [descr dest] FROM OBRETOR ORDER BY dest"
                 Else
-                    GD.SetSqlString = "SELECT DISTINCT dest, [descr dest] FROM OBRETOR WHERE dest between '" + ricercaSql + "' and '" + ricercaSql + "ZZZZZZZZZZZ' ORDER BY dest"
+                    GD.SetSqlString = "SELECT DISTINCT dest, [descr dest] FROM OBRETOR WHERE dest between '" + RicercaConPuntino + "' and '" + RicercaConPuntino + "ZZZZZZZZZZZ' ORDER BY dest"
                 End If
             Case "1° Beneficiario"
                 GD.DG_AggiungiColonna("benef", "Beneficiario", "String", True, 0, False, False, False, True, "BOTTONE")
                 If RicercaConPuntino = "" Then
                     GD.SetSqlString = "SELECT DISTINCT benef FROM OBRETOR ORDER BY benef"
                 Else
-                    GD.SetSqlString = "SELECT DISTINCT benef FROM OBRETOR WHERE benef between '" + ricercaSql + "' and '" + ricercaSql + "ZZZZZZZZZZZ' ORDER BY benef"
+                    GD.SetSqlString = "SELECT DISTINCT benef FROM OBRETOR WHERE benef between '" + RicercaConPuntino + "' and '" + RicercaConPuntino + "ZZZZZZZZZZZ' ORDER BY benef"
                 End If
             Case "Ns Referente"
                 GD.DG_AggiungiColonna("referente", "Referente", "String", True, 0, False, False, False, True, "BOTTONE")
@@ -574,17 +573,17 @@ Public Class frmReportPratiche
                     ' lets it bind to the "referente" grid column.
                     GD.SetSqlString = "SELECT DISTINCT(Utente) as Referente FROM OBRETOR ORDER BY Utente"
                 Else
-                    GD.SetSqlString = "SELECT DISTINCT(Utente) as Referente FROM OBRETOR WHERE Utente between '" + ricercaSql + "' and '" + ricercaSql + "ZZZZZZZZZZZ' ORDER BY Utente"
+                    GD.SetSqlString = "SELECT DISTINCT(Utente) as Referente FROM OBRETOR WHERE Utente between '" + RicercaConPuntino + "' and '" + RicercaConPuntino + "ZZZZZZZZZZZ' ORDER BY Utente"
                 End If
             Case "Citta'"
                 GD.DG_AggiungiColonna("citta'", "Citta'", "String", True, 0, False, False, False, True, "BOTTONE")
                 If RicercaConPuntino = "" Then
                     ' The column name contains an apostrophe, so it is bracketed here and aliased
-                    ' without the apostrophe. The doubled quotes in ricercaSql apply only to the
-                    ' compared text, not to this name.
+                    ' without the apostrophe. The doubled quotes in RicercaConPuntino apply only to
+                    ' the compared text, not to this name.
                     GD.SetSqlString = "SELECT DISTINCT([citta']) as citta FROM OBRETOR ORDER BY [citta']"
                 Else
-                    GD.SetSqlString = "SELECT DISTINCT([citta']) as citta FROM OBRETOR WHERE [citta'] between '" + ricercaSql + "' and '" + ricercaSql + "ZZZZZZZZZZZ' ORDER BY [citta']"
+                    GD.SetSqlString = "SELECT DISTINCT([citta']) as citta FROM OBRETOR WHERE [citta'] between '" + RicercaConPuntino + "' and '" + RicercaConPuntino + "ZZZZZZZZZZZ' ORDER BY [citta']"
                 End If
             Case "Provincia"
                 GD.DG_AggiungiColonna("prv", "Prv", "String", True, 0, False, False, False, True, "BOTTONE")
@@ -594,7 +593,7 @@ Public Class frmReportPratiche
                 If RicercaConPuntino = "" Then
                     GD.SetSqlString = "SELECT DISTINCT prv, provincia FROM OBRETOR ORDER BY prv"
                 Else
-                    GD.SetSqlString = "SELECT DISTINCT prv, provincia FROM OBRETOR WHERE prv between '" + ricercaSql + "' and '" + ricercaSql + "ZZZZZZZZZZZ' ORDER BY prv"
+                    GD.SetSqlString = "SELECT DISTINCT prv, provincia FROM OBRETOR WHERE prv between '" + RicercaConPuntino + "' and '" + RicercaConPuntino + "ZZZZZZZZZZZ' ORDER BY prv"
                 End If
             Case "Stato pratica"
                 ' Stato pratica ignores the typed text and always lists every distinct state.

@@ -46,7 +46,6 @@ Public Class frmReportVoli
     Protected Overrides Function getFiltro(ByVal ctrlFiltro As DG_ControlloFiltro, ByRef Utilizzato As Boolean, ByRef raisedError As String) As String
 
         Dim Filtro, CampoFiltro As String
-        Dim pippo As String
 
         ' The filter is chosen by the caption shown in the combo, so each Case label must match a
         ' caption passed to AddFiltro in creaPannelloFiltri exactly.
@@ -81,9 +80,7 @@ Public Class frmReportVoli
 
                 ' ToUpper lets "yes" or "Yes" match; any other text falls to Case Else and adds no
                 ' condition on VP.
-                pippo = ctrlFiltro.DG_TextFiltro1.DG_Text.Text.ToUpper
-
-                Select Case pippo
+                Select Case ctrlFiltro.DG_TextFiltro1.DG_Text.Text.ToUpper
                     Case "YES"
                         ' The list shows YES/NO, but the VP column is compared against the single
                         ' letters Y and N.

@@ -35,7 +35,7 @@ Public Class frmTabella
 
             repo.Open()
 
-            Dim rows As Integer = repo.ExecQueryTable("SELECT * FROM Obretor", tblObretor)
+            repo.ExecQueryTable("SELECT * FROM Obretor", tblObretor)
 
             DataGridView1.DataSource = tblObretor
 

@@ -59,7 +59,7 @@ Public Class BaseDAO
     End Function
 
     Public Shared Sub CloseAllConnections()
-        Dim myos As DatabaseManager
+        Dim db As DatabaseManager
         ' Keys are copied first because removing Hashtable entries while enumerating its Keys
         ' throws. With no connections the array is empty and the loop does nothing.
         Dim arrConnName(connTable.Keys.Count - 1) As String
@@ -68,13 +68,13 @@ Public Class BaseDAO
 
         Dim myConnName As String
         For Each myConnName In arrConnName
-            myos = CType(connTable(myConnName), DatabaseManager)
+            db = CType(connTable(myConnName), DatabaseManager)
             ' The entry is removed before closing, so the next GetConnection for this table
             ' creates a new connection.
             connTable.Remove(myConnName)
-            If myos IsNot Nothing Then
-                myos.Close()
-                myos.Dispose()
+            If db IsNot Nothing Then
+                db.Close()
+                db.Dispose()
             End If
         Next
     End Sub

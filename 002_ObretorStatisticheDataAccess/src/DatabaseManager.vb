@@ -362,7 +362,6 @@ Public Class DatabaseManager
     ''' </summary>
     Public Function ExecNonQueries(ByVal query() As String) As Integer
         Dim dbComm As Data.Common.DbCommand = Nothing
-        Dim nCount As Integer
         Dim dbTrans As Data.Common.DbTransaction = Nothing
         If _conn Is Nothing OrElse _conn.State <> ConnectionState.Open Then
             Throw New DatabaseAccessException
@@ -375,7 +374,7 @@ Public Class DatabaseManager
                     dbComm.CommandText = q
                     dbComm.Connection = _conn
                     dbComm.Transaction = dbTrans
-                    nCount = dbComm.ExecuteNonQuery()
+                    dbComm.ExecuteNonQuery()
                     dbComm.Dispose()
                 End If
             Next
@@ -398,7 +397,6 @@ Public Class DatabaseManager
     ''' </summary>
     Public Function ExecNonQueries(ByVal query() As String, ByVal trans As Data.Common.DbTransaction) As Integer
         Dim dbComm As Data.Common.DbCommand = Nothing
-        Dim nCount As Integer
         If _conn Is Nothing OrElse _conn.State <> ConnectionState.Open Then
             Throw New DatabaseAccessException
         End If
@@ -409,7 +407,7 @@ Public Class DatabaseManager
                     dbComm.CommandText = q
                     dbComm.Connection = _conn
                     dbComm.Transaction = trans
-                    nCount = dbComm.ExecuteNonQuery()
+                    dbComm.ExecuteNonQuery()
                     dbComm.Dispose()
                 End If
             Next
@@ -686,7 +684,7 @@ Public Class DatabaseManager
     End Function
 
 #Region "Dynamic Query Fields"
-    Friend Class DyamicQueryField
+    Friend Class DynamicQueryField
         Public Campo As String
         Public Valore As String
         Public Tipo As FieldType
@@ -695,14 +693,14 @@ Public Class DatabaseManager
     ''' Fields pending for the next CreaDynamicInsertQuery. The list is created on the first add
     ''' and discarded after each build, so every insert starts empty.
     ''' </summary>
-    Private _dyamicQueryFieldsList As List(Of DyamicQueryField)
+    Private _dynamicQueryFieldsList As List(Of DynamicQueryField)
     ''' <summary>
     ''' String values are wrapped in single quotes with embedded quotes doubled: it's becomes
     ''' 'it''s'. Numerico values go in unchanged and must already be valid SQL literals. A
     ''' Nothing Valore of a non-numeric type throws.
     ''' </summary>
     Public Sub AddDynamicQueryField(ByVal Campo As String, ByVal Valore As String, ByVal Tipo As FieldType)
-        Dim f As New DyamicQueryField
+        Dim f As New DynamicQueryField
         f.Campo = Campo
         f.Tipo = Tipo
         Select Case Tipo
@@ -711,10 +709,10 @@ Public Class DatabaseManager
             Case Else
                 f.Valore = "'" + Valore.Replace("'", "''") + "'"
         End Select
-        If _dyamicQueryFieldsList Is Nothing Then
-            _dyamicQueryFieldsList = New List(Of DyamicQueryField)
+        If _dynamicQueryFieldsList Is Nothing Then
+            _dynamicQueryFieldsList = New List(Of DynamicQueryField)
         End If
-        _dyamicQueryFieldsList.Add(f)
+        _dynamicQueryFieldsList.Add(f)
     End Sub
     ''' <summary>
     ''' Builds, for example, INSERT INTO t (a,b) VALUES (1,'x') from the fields in add order,
@@ -725,7 +723,7 @@ Public Class DatabaseManager
         Dim q As String
         Dim cols As String = ""
         Dim vals As String = ""
-        For Each df As DyamicQueryField In _dyamicQueryFieldsList
+        For Each df As DynamicQueryField In _dynamicQueryFieldsList
             cols = cols + df.Campo + ","
             vals = vals + df.Valore + ","
         Next
@@ -733,8 +731,8 @@ Public Class DatabaseManager
         If vals.EndsWith(",") Then vals = vals.Remove(vals.Length - 1, 1)
         q = "INSERT INTO " + tableName + " "
         q = q + "(" + cols + ") VALUES (" + vals + ")"
-        _dyamicQueryFieldsList.Clear()
-        _dyamicQueryFieldsList = Nothing
+        _dynamicQueryFieldsList.Clear()
+        _dynamicQueryFieldsList = Nothing
         Return q
     End Function
 #End Region

@@ -227,7 +227,6 @@ Public Class ServiziDAO
     End Function
 
     Public Shared Function GetCodStatDescr(ByVal azienda As String, ByVal key As String) As String
-        Dim nRetVal As Integer = 0
         Dim sCommand As String
         Dim nRecordsAffected As Integer
         Dim keyCodStat As Object = Nothing
@@ -254,7 +253,6 @@ Public Class ServiziDAO
     End Function
 
     Public Shared Function GetVoucherDescr(ByVal azienda As String, ByVal tipo As String, ByVal key As String) As String
-        Dim nRetVal As Integer = 0
         Dim sCommand As String
         Dim nRecordsAffected As Integer
         Dim keyVoucher As Object = Nothing
@@ -278,7 +276,6 @@ Public Class ServiziDAO
 
 
     Public Shared Function GetCategoriaDescr(ByVal azienda As String, ByVal key As String) As String
-        Dim nRetVal As Integer = 0
         Dim sCommand As String
         Dim nRecordsAffected As Integer
         Dim keyCat As Object = Nothing
@@ -299,7 +296,6 @@ Public Class ServiziDAO
     End Function
 
     Public Shared Function GetDestinazioneDescr(ByVal azienda As String, ByVal key As String) As String
-        Dim nRetVal As Integer = 0
         Dim sCommand As String
         Dim nRecordsAffected As Integer
         Dim keyDes As Object = Nothing
@@ -320,7 +316,6 @@ Public Class ServiziDAO
     End Function
 
     Public Shared Function GetPercorsoDescr(ByVal azienda As String, ByVal key As String) As String
-        Dim nRetVal As Integer = 0
         Dim sCommand As String
         Dim nRecordsAffected As Integer
         Dim keyPer As Object = Nothing
@@ -346,7 +341,6 @@ Public Class ServiziDAO
     ''' Returns every column of the rows matching the service key, or Nothing when none match.
     ''' </summary>
     Public Shared Function Servizio_Read(ByVal azienda As String, ByVal key As String) As DataTable
-        Dim nRetVal As Integer = 0
         Dim nRecordsAffected As Integer
         Dim heads As DataTable = Nothing
         Dim oDatabaseManager As DatabaseManager = Nothing
@@ -367,7 +361,6 @@ Public Class ServiziDAO
     ''' Nothing when the service has none.
     ''' </summary>
     Public Shared Function Servizio_GetSottoServizi(ByVal azienda As String, ByVal key As String) As DataTable
-        Dim nRetVal As Integer = 0
         Dim sCommand As String
         Dim nRecordsAffected As Integer
         Dim heads As DataTable = Nothing
@@ -402,7 +395,6 @@ Public Class ServiziDAO
         (ByVal azienda As String, ByVal keyServizio As String, ByVal keySottoServizio As String) As DataTable
         ' Both the service and the sub-service code must match. The result is Nothing when no
         ' row does.
-        Dim nRetVal As Integer = 0
         Dim sCommand As String
         Dim nRecordsAffected As Integer
         Dim heads As DataTable = Nothing
@@ -426,7 +418,6 @@ Public Class ServiziDAO
 
     Public Shared Function Servizio_GetDisponibilità _
         (ByVal azienda As String, ByVal nomeServizio As String, ByVal nomeSottoServizio As String) As DataTable
-        Dim nRetVal As Integer = 0
         Dim nRiga As Integer = 1
         Dim nomeGruppo As String
         Dim sCommand As String
@@ -503,8 +494,6 @@ Public Class ServiziDAO
 
     Public Shared Function Servizio_CostiGetTestataListini _
         (ByVal azienda As String, ByVal nomeServizio As String, ByVal nomeSottoServizio As String) As DataTable
-        Dim nRetVal As Integer = 0
-        Dim nRiga As Integer = 1
         Dim nomeGruppo As String
         Dim sCommand As String
         Dim nRecordsAffected As Integer
@@ -547,7 +536,6 @@ Public Class ServiziDAO
                     Case "S"
                         currentRow("tipo_descr") = "Specifico" : currentRow("cliente_descr") = ""
                 End Select
-                nRiga += 1
             Next
 
         End If
@@ -560,7 +548,6 @@ Public Class ServiziDAO
     Public Shared Function Servizio_CostiGetRigheListino _
         (ByVal azienda As String, ByVal nomeServizio As String, ByVal nomeSottoServizio As String, _
          ByVal tipo As String, ByVal codiceListino As String) As DataTable
-        Dim nRetVal As Integer = 0
         Dim nRiga As Integer = 1
         Dim nomeGruppo As String
         Dim sCommand As String
@@ -629,8 +616,6 @@ Public Class ServiziDAO
 
     Public Shared Function Servizio_PrezziGetTestataListini _
        (ByVal azienda As String, ByVal nomeServizio As String, ByVal nomeSottoServizio As String) As DataTable
-        Dim nRetVal As Integer = 0
-        Dim nRiga As Integer = 1
         Dim nomeTabella As String
         Dim nomeGruppo As String
         Dim sCommand As String
@@ -675,7 +660,6 @@ Public Class ServiziDAO
                     Case "S"
                         currentRow("tipo_descr") = "Specifico" : currentRow("cliente_descr") = ""
                 End Select
-                nRiga += 1
             Next
 
         End If
@@ -688,7 +672,6 @@ Public Class ServiziDAO
     Public Shared Function Servizio_PrezziGetRigheListino _
        (ByVal azienda As String, ByVal nomeServizio As String, ByVal nomeSottoServizio As String, _
         ByVal tipo As String, ByVal codiceListino As String) As DataTable
-        Dim nRetVal As Integer = 0
         Dim nRiga As Integer = 1
         Dim nomeTabella As String
         Dim nomeGruppo As String

@@ -7,14 +7,14 @@ Public Class ZipManager
         Dim outStream As FileStream = Nothing
 
         Try
-                ' FileMode.Create overwrites an existing file.
-                outStream = New FileStream(destPath, FileMode.Create)
-                Dim buf As Byte() = New Byte(1024) {}
-                Dim len As Integer = inStream.Read(buf, 0, 1024)
-                While len > 0
-                    outStream.Write(buf, 0, len)
-                    len = inStream.Read(buf, 0, 1024)
-                End While
+            ' FileMode.Create overwrites an existing file.
+            outStream = New FileStream(destPath, FileMode.Create)
+            Dim buf As Byte() = New Byte(1024) {}
+            Dim len As Integer = inStream.Read(buf, 0, 1024)
+            While len > 0
+                outStream.Write(buf, 0, len)
+                len = inStream.Read(buf, 0, 1024)
+            End While
         Finally
             ' Both streams are closed even if the copy fails, so the caller gives up the
             ' input stream.
@@ -132,7 +132,6 @@ Public Class ZipManager
 
         Dim z As ICSharpCode.SharpZipLib.Zip.ZipFile
         Dim fileData As Byte()
-        Dim zfile As ZipEntry
 
         If Not File.Exists(pathInputFile) Then
             Return 0
@@ -143,8 +142,6 @@ Public Class ZipManager
 
         z = ICSharpCode.SharpZipLib.Zip.ZipFile.Create(pathZipFile)
         Try
-
-            zfile = New ZipEntry(Path.GetFileName(pathInputFile))
 
             If password <> "" Then
 

@@ -660,16 +660,16 @@ Public Class frmReportBase
                             myTable = _rptDocument.Database.Tables(0)
                             myTable.ApplyLogOnInfo(logOnInfo)
 
-                            Dim myTable_Periodo As CrystalDecisions.CrystalReports.Engine.Table
-                            myTable_Periodo = _rptDocument.Database.Tables(1)
-                            myTable_Periodo.ApplyLogOnInfo(logOnInfo)
+                            Dim myTable_Tratte As CrystalDecisions.CrystalReports.Engine.Table
+                            myTable_Tratte = _rptDocument.Database.Tables(1)
+                            myTable_Tratte.ApplyLogOnInfo(logOnInfo)
                         Else
                             Dim myTable As CrystalDecisions.CrystalReports.Engine.Table
                             myTable = _rptDocument.Database.Tables(0)
                             myTable.ApplyLogOnInfo(logOnInfo)
-                            Dim sottorerport_logOnInfo As CrystalDecisions.CrystalReports.Engine.Table
-                            sottorerport_logOnInfo = _rptDocument.Database.Tables(1)
-                            sottorerport_logOnInfo.ApplyLogOnInfo(logOnInfo2)
+                            Dim myTable_Sottoreport As CrystalDecisions.CrystalReports.Engine.Table
+                            myTable_Sottoreport = _rptDocument.Database.Tables(1)
+                            myTable_Sottoreport.ApplyLogOnInfo(logOnInfo2)
                         End If
                     End If
                 Case 3
@@ -681,9 +681,9 @@ Public Class frmReportBase
                     myTable_Periodo = _rptDocument.Database.Tables(1)
                     myTable_Periodo.ApplyLogOnInfo(logOnInfo)
 
-                    Dim sottorerport_logOnInfo As CrystalDecisions.CrystalReports.Engine.Table
-                    sottorerport_logOnInfo = _rptDocument.Database.Tables(2)
-                    sottorerport_logOnInfo.ApplyLogOnInfo(logOnInfo2)
+                    Dim myTable_Sottoreport As CrystalDecisions.CrystalReports.Engine.Table
+                    myTable_Sottoreport = _rptDocument.Database.Tables(2)
+                    myTable_Sottoreport.ApplyLogOnInfo(logOnInfo2)
 
             End Select
 
@@ -691,40 +691,38 @@ Public Class frmReportBase
             'Codice per trovare i sottoreport con tabelle excel
 
             Dim mySection As CrystalDecisions.CrystalReports.Engine.Section
-            Dim mySection1 As Integer
-            Dim myReportObject As Integer
+            Dim sectionIndex As Integer
+            Dim objectIndex As Integer
             Dim mySubReport As CrystalDecisions.CrystalReports.Engine.SubreportObject
             Dim mySubReportDoc As CrystalDecisions.CrystalReports.Engine.ReportDocument
-            Dim myTable2 As Integer
+            Dim tableIndex As Integer
 
-            'Columns
-            For mySection1 = 0 To _rptDocument.ReportDefinition.Sections.Count - 1
-                'Rows
-                For myReportObject = 0 To _rptDocument.ReportDefinition.Sections(mySection1).ReportObjects.Count - 1
+            For sectionIndex = 0 To _rptDocument.ReportDefinition.Sections.Count - 1
+                For objectIndex = 0 To _rptDocument.ReportDefinition.Sections(sectionIndex).ReportObjects.Count - 1
                     ' Every subreport found in any section has all its tables repointed, not only
                     ' spreadsheet tables.
-                    mySection = _rptDocument.ReportDefinition.Sections(mySection1)
+                    mySection = _rptDocument.ReportDefinition.Sections(sectionIndex)
                     'Se il report ha un sottoreport
-                    If mySection.ReportObjects(myReportObject).Kind = CrystalDecisions.Shared.ReportObjectKind.SubreportObject Then
+                    If mySection.ReportObjects(objectIndex).Kind = CrystalDecisions.Shared.ReportObjectKind.SubreportObject Then
                         ' Studiamo il subreport e cerchiamo le tabelle excel
-                        mySubReport = CType(mySection.ReportObjects(myReportObject), CrystalDecisions.CrystalReports.Engine.SubreportObject)
+                        mySubReport = CType(mySection.ReportObjects(objectIndex), CrystalDecisions.CrystalReports.Engine.SubreportObject)
                         mySubReportDoc = mySubReport.OpenSubreport(mySubReport.SubreportName)
 
 
                         'aggiornare le connessioni per tutte le tabelle del sottoreport
-                        For myTable2 = 0 To mySubReportDoc.Database.Tables.Count - 1
+                        For tableIndex = 0 To mySubReportDoc.Database.Tables.Count - 1
 
-                            Dim oleDbConnection2 As New CrystalDecisions.Shared.TableLogOnInfo
+                            Dim logOnInfoSottoreport As New CrystalDecisions.Shared.TableLogOnInfo
                             ' Credenziali per il database odbc (excel)
-                            If mySubReportDoc.DataSourceConnections.Item(myTable2).DatabaseName.ToLower <> "" Then
+                            If mySubReportDoc.DataSourceConnections.Item(tableIndex).DatabaseName.ToLower <> "" Then
                                 ' The source file name is kept but moved under the working
                                 ' directory, lowercased. The server name is used when the database
                                 ' name is empty.
-                                oleDbConnection2.ConnectionInfo.ServerName = MyApp.AppWorkingDirectory + "\" + mySubReportDoc.DataSourceConnections.Item(myTable2).DatabaseName.ToLower
+                                logOnInfoSottoreport.ConnectionInfo.ServerName = MyApp.AppWorkingDirectory + "\" + mySubReportDoc.DataSourceConnections.Item(tableIndex).DatabaseName.ToLower
                             Else
-                                oleDbConnection2.ConnectionInfo.ServerName = MyApp.AppWorkingDirectory + "\" + mySubReportDoc.DataSourceConnections.Item(myTable2).ServerName.ToLower
+                                logOnInfoSottoreport.ConnectionInfo.ServerName = MyApp.AppWorkingDirectory + "\" + mySubReportDoc.DataSourceConnections.Item(tableIndex).ServerName.ToLower
                             End If
-                            mySubReportDoc.Database.Tables(myTable2).ApplyLogOnInfo(oleDbConnection2)
+                            mySubReportDoc.Database.Tables(tableIndex).ApplyLogOnInfo(logOnInfoSottoreport)
                         Next
                     End If
                 Next
@@ -852,16 +850,12 @@ Public Class frmReportBase
         ' The entries are set to Nothing but the arrays keep their length, and NumeroFiltro is
         ' left unchanged.
         If Not (FiltriNomeTabella Is Nothing) Then
-            If Not (FiltriNomeTabella Is Nothing) Then
-                'Svuoto gli array 
-                Array.Clear(FiltriNomeTabella, 0, FiltriNomeTabella.Length)
-            End If
+            'Svuoto gli array 
+            Array.Clear(FiltriNomeTabella, 0, FiltriNomeTabella.Length)
         End If
         If Not (FiltriNomeCampo Is Nothing) Then
-            If Not (FiltriNomeCampo Is Nothing) Then
-                'Svuoto gli array
-                Array.Clear(FiltriNomeCampo, 0, FiltriNomeCampo.Length)
-            End If
+            'Svuoto gli array
+            Array.Clear(FiltriNomeCampo, 0, FiltriNomeCampo.Length)
         End If
 
     End Sub

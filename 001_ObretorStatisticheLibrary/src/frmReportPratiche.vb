@@ -165,7 +165,7 @@ Public Class frmReportPratiche
         Select Case _reportIndex
             ' These four reports use the chart button for the internal layout and the detail
             ' button for the external one. The second Select keeps that pairing: for example,
-            ' PraticheDestinazioneInternoExterno puts pra_dest_procap_int.rpt on the chart button
+            ' erpElencoPraDestProcap puts pra_dest_procap_int.rpt on the chart button
             ' and pra_dest_procap_ext.rpt on the detail button. Swapping the files without
             ' swapping the captions would mislabel them.
             Case AppConstants.EnumReportPratiche.erpElencoPratichePromotore, AppConstants.EnumReportPratiche.erpPeriodoPromotori, AppConstants.EnumReportPratiche.erpPeriodoPromotoriSenzaClienti, AppConstants.EnumReportPratiche.erpElencoPraDestProcap
@@ -307,7 +307,7 @@ Public Class frmReportPratiche
                 Me.DG_PannelloFiltri.ReportDettaglio = True
                 Me.DG_PannelloFiltri.ReportGrafico = True
 
-            ' Unlike PraticheStatisticoRiepilogo, this summary chart does not touch the
+            ' Unlike erpGraficoCodStatistici, this summary chart does not touch the
             ' statistical-code selector.
             Case AppConstants.EnumReportPratiche.erpGraficoCodStatistici2
                 _reportFileGrafico = "pra_periodo_stat_riep2.rpt"

@@ -41,8 +41,7 @@ Module DG_FunzioniComuni
         ' Incapsulamento della funzione che scrive nel file id configurazione
         '------------------------------------------------------------------------
 
-        Dim Lunghezza As Long
-        Lunghezza = WritePrivateProfileString(Sez, Key, Valore, File)
+        WritePrivateProfileString(Sez, Key, Valore, File)
     End Sub
 
     Public Function DG_ConvertiData(ByVal strData As String) As String

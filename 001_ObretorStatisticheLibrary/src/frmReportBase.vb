@@ -116,11 +116,10 @@ Public Class frmReportBase
         Utilizzato = ComparaFiltri(nomeTabella, nomeCampo)
 
         Dim sb As New StringBuilder()
-        Dim strTemp As String = ""
         Dim optRicerca As Boolean
         fromValue = fromValue.Trim()
         toValue = toValue.Trim()
-        If fromValue = strTemp And toValue = strTemp Then
+        If fromValue = "" And toValue = "" Then
             Return ""
         Else
             optRicerca = False
@@ -138,7 +137,7 @@ Public Class frmReportBase
                 If fromValue.ToUpper() = "Valori vuoti".ToUpper() Then
                     sb.AppendFormat("{0} >= ''", GetQueryFieldName(nomeTabella, nomeCampo))
 
-                ElseIf fromValue <> strTemp Then
+                ElseIf fromValue <> "" Then
                     ' Double quotes are doubled so the value stays a single Crystal string
                     ' literal.
                     sb.AppendFormat("{0} >= ""{1}""", GetQueryFieldName(nomeTabella, nomeCampo), fromValue.Replace("""", """"""))
@@ -147,14 +146,14 @@ Public Class frmReportBase
                 If toValue.ToUpper() = "Valori vuoti".ToUpper() Then
                     sb.AppendFormat("{0}{1} <= ''", If(sb.Length > 0, " AND ", ""), GetQueryFieldName(nomeTabella, nomeCampo))
 
-                ElseIf toValue <> strTemp Then
+                ElseIf toValue <> "" Then
                     sb.AppendFormat("{0}{1} <= ""{2}""", If(sb.Length > 0, " AND ", ""), GetQueryFieldName(nomeTabella, nomeCampo), toValue.Replace("""", """"""))
                 End If
             Else
-                If fromValue <> strTemp Then
+                If fromValue <> "" Then
                     sb.Append(" {" + nomeTabella + "." + nomeCampo + "} <> """ & fromValue.Replace("<>", "").Replace("""", """""") & """")
                     'NELLA CLAUSOLA WHERE CAMBIA IL SEGNO
-                ElseIf toValue <> strTemp Then
+                ElseIf toValue <> "" Then
                     sb.Append(" {" + nomeTabella + "." + nomeCampo + "} <> """ & toValue.Replace("<>", "").Replace("""", """""") & """")
                 End If
             End If
@@ -223,10 +222,9 @@ Public Class frmReportBase
     ''' </summary>
     Protected Function getFiltroSingoloText(ByVal nomeTabella As String, ByVal nomeCampo As String, ByVal value As String) As String
         Dim sb As String = ""
-        Dim strTemp As String = ""
 
         value = value.Trim()
-        If value <> strTemp Then
+        If value <> "" Then
             If value.ToUpper() <> "Valori vuoti".ToUpper() Then
                 sb = " {" + nomeTabella + "." + nomeCampo + "} = """ & value.Replace("""", """""") & """"
             End If

@@ -500,7 +500,7 @@ Public Class frmReportBase
     End Function
 
     'EVENTI FORM
-    Private Sub frmShowReport_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmReportBase_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         SuspendLayout()
 
@@ -513,7 +513,7 @@ Public Class frmReportBase
 
         ResumeLayout()
     End Sub
-    Private Sub frmShowReport_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub frmReportBase_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If _rptDocument IsNot Nothing Then
             _rptDocument.Dispose()
         End If
